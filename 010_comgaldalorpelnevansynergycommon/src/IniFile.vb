@@ -18,58 +18,6 @@ Public Class IniFile
     Private strFilename As String = Nothing
 #End Region
 
-#Region " API Declarations (for Win32 PInvoke) "
-
-    ''' <summary>
-    ''' Read the pointer buffer with the appropriate result
-    ''' </summary>
-    ''' <returns></returns>
-    ''' <remarks></remarks>
-    Private Declare Ansi Function GetPrivateProfileSectionNames Lib "kernel32.dll" Alias "GetPrivateProfileSectionNamesA" (ByVal lpReturnedString As IntPtr, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-
-    ''' <summary>
-    ''' Reads a value from an inifile
-    ''' </summary>
-    ''' <param name="lpApplicationName">the section in the ini file</param>
-    ''' <param name="lpKeyName">the key under the section to set</param>
-    ''' <param name="lpDefault">default value if the key is not found</param>
-    ''' <param name="lpReturnedString">returned value</param>
-    ''' <param name="nSize">maximal length of the returned value</param>
-    ''' <param name="lpFileName">inifile to read from</param>
-    ''' <returns>
-    ''' The number of characters in the buffer read from the file 
-    ''' </returns>
-    ''' <remarks></remarks>
-    Private Declare Ansi Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
-        ByVal lpKeyName As String, ByVal lpDefault As String, _
-        ByVal lpReturnedString As IntPtr, ByVal nSize As Integer, _
-        ByVal lpFileName As String) As Integer
-
-    ''' <summary>
-    ''' Sets value of a key under a given section on an inifile
-    ''' </summary>
-    ''' <param name="lpApplicationName">the section in the ini file</param>
-    ''' <param name="lpKeyName">the key under the section to set</param>
-    ''' <param name="lpString">new value for the key</param>
-    ''' <param name="lpFileName">inifile to write to</param>
-    ''' <returns>Nonzero if the function is successful; zero otherwise. To get extended error information, call GetLastError.</returns>
-    ''' <remarks></remarks>
-    Private Declare Ansi Function WritePrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
-           ByVal lpKeyName As String, ByVal lpString As String, _
-           ByVal lpFileName As String) As Integer
-
-    ' Works with integers
-    Private Declare Ansi Function GetPrivateProfileInt Lib "kernel32.dll" Alias "GetPrivateProfileIntA" (ByVal lpApplicationName As String, _
-        ByVal lpKeyName As String, ByVal nDefault As Integer, _
-        ByVal lpFileName As String) As Integer
-
-    'With WritePrivateProfileString to flush out the buffer upon ending
-    Private Declare Ansi Function FlushPrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As Integer, _
-        ByVal lpKeyName As Integer, ByVal lpString As Integer, _
-           ByVal lpFileName As String) As Integer
-
-#End Region
-
 #Region " Shared Declarations (for allocating one common buffer for threadsafe-ness "
 
     ''' <summary>

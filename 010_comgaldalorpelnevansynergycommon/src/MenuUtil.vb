@@ -104,15 +104,15 @@ Public Class MenuUtil
                 Dim o2 As Object = pi2.GetValue(tsDest, Nothing)
 
                 ' Add the handlers from tsSource.
-                If TypeOf (o1) Is ComponentModel.EventHandlerList _
-                    And TypeOf (o2) Is ComponentModel.EventHandlerList Then
+                If TypeOf (o1) Is System.ComponentModel.EventHandlerList _
+                    And TypeOf (o2) Is System.ComponentModel.EventHandlerList Then
                     ' AddHandlers combines each source delegate into the new item's list under
                     ' the same event key, so Click and the other events of the clone call the
                     ' same methods as the original, with the clone as sender.
-                    Dim eventSource As ComponentModel.EventHandlerList = _
-                        DirectCast(o1, ComponentModel.EventHandlerList)
-                    Dim eventDest As ComponentModel.EventHandlerList = _
-                        DirectCast(o2, ComponentModel.EventHandlerList)
+                    Dim eventSource As System.ComponentModel.EventHandlerList = _
+                        DirectCast(o1, System.ComponentModel.EventHandlerList)
+                    Dim eventDest As System.ComponentModel.EventHandlerList = _
+                        DirectCast(o2, System.ComponentModel.EventHandlerList)
 
                     ' Copy the EventHandlerList.
                     eventDest.AddHandlers(eventSource)

@@ -8,9 +8,9 @@ Public Module modAppUtil
         Dim locUrl As String = ass.Location.ToString
         Dim nLastIndex As Integer
 
-        ' Example: an entry assembly at C:\Tools\app.exe gives C:\Tools; a path with no backslash,
-        ' or with one only at index 0, comes back unchanged.
-        nLastIndex = locUrl.LastIndexOf("\"c)
+        ' Example: an entry assembly at C:\Tools\app.exe gives C:\Tools (/opt/app/app.exe gives
+        ' /opt/app); a path with no separator, or with one only at index 0, comes back unchanged.
+        nLastIndex = locUrl.LastIndexOf(IO.Path.DirectorySeparatorChar)
         If (nLastIndex > 0) Then
             locUrl = locUrl.Substring(0, nLastIndex)
         End If

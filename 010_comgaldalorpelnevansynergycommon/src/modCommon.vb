@@ -74,7 +74,7 @@ Public Module modCommon
 
     Public Const ID_CAPACITY_WIZARD As String = ID_PELNEVAN_PLUGIN_PREFIX & "CapacityWizardPlugin"
     Public Const ID_ADHOC_CAPACITY_VISUALIZER As String = ID_PELNEVAN_PLUGIN_PREFIX & "AdHocCapacityVisualizerPlugin"
-    Public Const ID_REVERSE_ADHOC_CAPACITY_VISUALIZER As String = "ID_PELNEVAN_PLUGIN_PREFIX & ReverseAdHocCapacityVisualizerPlugin"
+    Public Const ID_REVERSE_ADHOC_CAPACITY_VISUALIZER As String = ID_PELNEVAN_PLUGIN_PREFIX & "ReverseAdHocCapacityVisualizerPlugin"
     Public Const ID_ADVANCED_CAPACITY_VISUALIZER As String = ID_PELNEVAN_PLUGIN_PREFIX & "AdvancedCapacityVisualizerPlugin"
     Public Const ID_INDUSTRY_COMPARATIVE_CAPACITY_VISUALIZER As String = ID_PELNEVAN_PLUGIN_PREFIX & "IndustryComparativeCapacityVisualizerPlugin"
     Public Const ID_DEDUPLICATION_VISUALIZER As String = ID_PELNEVAN_PLUGIN_PREFIX & "DeduplicationVisualizerPlugin"

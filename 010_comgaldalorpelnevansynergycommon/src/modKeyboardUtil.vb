@@ -1,13 +1,6 @@
 Imports System.Runtime.InteropServices
 
 Public Module modKeyboardUtil
-        Public Declare Function MapVirtualKey Lib "user32" Alias "MapVirtualKeyA" (ByVal wCode As Integer, ByVal wMapType As Integer) As Integer
-        Public Declare Function ToAscii Lib "user32" (ByVal uVirtKey As Integer, ByVal uScanCode As Integer, ByVal lpbKeyState() As Byte, ByVal lpwTransKey() As Integer, ByVal fuState As Integer) As Integer
-        Public Declare Function ToUnicode Lib "user32" (ByVal wVirtKey As Integer, _
-                        ByVal wScanCode As Integer, ByVal lpKeyState() As Byte, _
-                            ByVal pwszBuff As String, ByVal cchBuff As Integer, ByVal wFlags As Integer) As Integer
-    Public Declare Function GetKeyboardState Lib "user32.dll" (ByVal lpKeyState() As Byte) As Long
-
     Public Function ConvertVirtualKeyToCharacter(ByVal uKeyCode As UInteger) As Char
 
         Dim KeyTransBuffer() As Integer
