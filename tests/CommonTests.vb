@@ -83,15 +83,10 @@ Public Class AppUtilTests
 
     <Fact>
     Public Sub ApplicationDirectoryIsTheEntryAssemblysFolder()
-        Dim entry As Assembly = GetType(AppUtilTests).Assembly
-        Dim domain As AppDomain = AppDomain.CreateDomain("entry", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Try
-            domain.ExecuteAssembly(entry.Location)
-            Assert.Equal(Path.GetDirectoryName(entry.Location), domain.GetData("dir"))
-            Assert.Equal(entry.GetName().Version.ToString(), domain.GetData("version"))
-        Finally
-            AppDomain.Unload(domain)
-        End Try
+        InEntryDomain(Sub(domain)
+                          Assert.Equal(Path.GetDirectoryName(TestExe), domain.GetData("dir"))
+                          Assert.Equal(GetType(AppUtilTests).Assembly.GetName().Version.ToString(), domain.GetData("version"))
+                      End Sub)
     End Sub
 
     <Fact>
@@ -128,10 +123,3 @@ Public Class CommonModuleTests
 
 End Class
 
-' Run as the entry assembly of its own AppDomain, it reports what modAppUtil finds there.
-Public Module EntryPoint
-    Public Sub Main()
-        AppDomain.CurrentDomain.SetData("dir", modAppUtil.getApplicationDirectory())
-        AppDomain.CurrentDomain.SetData("version", modAppUtil.getApplicationVersion().ToString())
-    End Sub
-End Module

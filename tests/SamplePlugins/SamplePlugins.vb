@@ -1,0 +1,66 @@
+Imports System.Drawing
+Imports com.galdalor.pelnevan.synergy.pluginAPI
+
+Public MustInherit Class SamplePlugin
+    Inherits SynergyPlugin
+
+    Public Overrides Function getCommandLinkCategory() As SynergyPluginCategory
+        Return SynergyPluginCategory.TOOLS
+    End Function
+
+    Public Overrides Function getCommandLinkBitmap() As Bitmap
+        Return Nothing
+    End Function
+
+    Public Overrides Function getMenuItemBitmap() As Bitmap
+        Return Nothing
+    End Function
+
+    Public Overrides Function getFormType() As Type
+        Return GetType(SynergyForm)
+    End Function
+
+    Public Overrides Function getPluginId() As String
+        Return "sample." & getPluginName()
+    End Function
+
+End Class
+
+Public Class ZetaPlugin
+    Inherits SamplePlugin
+
+    Public Overrides Function getPluginName() As String
+        Return "Zeta"
+    End Function
+
+    Public Overrides Function getCommandLinkOrder() As Integer
+        Return 5
+    End Function
+
+End Class
+
+Public Class AlphaPlugin
+    Inherits SamplePlugin
+
+    Public Overrides Function getPluginName() As String
+        Return "Alpha"
+    End Function
+
+    Public Overrides Function getCommandLinkOrder() As Integer
+        Return 5
+    End Function
+
+End Class
+
+Public Class FirstPlugin
+    Inherits SamplePlugin
+
+    Public Overrides Function getPluginName() As String
+        Return "Mu"
+    End Function
+
+    Public Overrides Function getCommandLinkOrder() As Integer
+        Return 1
+    End Function
+
+End Class
