@@ -3,8 +3,13 @@ Imports System.IO
 ' Run as the entry assembly of its own AppDomain (see InEntryDomain), it reports there what the
 ' code finds when it runs as the program: the application directory and version, the plug-ins.
 Public Module EntryPoint
-    Public Sub Main()
+    Public Sub Main(ByVal args As String())
         Dim domain As AppDomain = AppDomain.CurrentDomain
+        If args.Length > 0 Then
+            ' A named scenario of the program (see FrameworkTests), run here as the program runs.
+            GetType(EntryPoint).Assembly.GetType("Synergy.Tests." & args(0)).GetMethod("Run").Invoke(Nothing, New Object() {args})
+            Return
+        End If
         domain.SetData("dir", modAppUtil.getApplicationDirectory())
         domain.SetData("version", modAppUtil.getApplicationVersion().ToString())
         Dim plugins As ISynergyPlugin() = SynergyPluginManager.getInstance().getPlugins()
@@ -20,12 +25,13 @@ Public Module EntryPoint
         End Get
     End Property
 
-    ' Runs Main in a new AppDomain with this test assembly as its entry and hands that domain on.
-    Public Sub InEntryDomain(ByVal check As Action(Of AppDomain))
+    ' Runs Main in a new AppDomain with this test assembly as its entry and hands that domain on;
+    ' with a scenario, Main runs that class's Run there.
+    Public Sub InEntryDomain(ByVal check As Action(Of AppDomain), ByVal ParamArray scenario As String())
         Dim setup As New AppDomainSetup With {.ApplicationBase = Path.GetDirectoryName(TestExe)}
         Dim domain As AppDomain = AppDomain.CreateDomain("entry", Nothing, setup)
         Try
-            domain.ExecuteAssembly(TestExe)
+            domain.ExecuteAssembly(TestExe, scenario)
             check(domain)
         Finally
             AppDomain.Unload(domain)
@@ -33,25 +39,30 @@ Public Module EntryPoint
     End Sub
 End Module
 
-' Answers the next modal dialog (a message box or a form shown with ShowDialog) by clicking its
-' button for the given result, from a timer that runs inside the dialog's modal loop.
+' Answers the next modal dialogs (message boxes or forms shown with ShowDialog), one answer
+' each in turn, by clicking the button for it, from a timer that runs inside the modal loops.
 Public Class ModalAnswer
     Private WithEvents tmr As New Timer With {.Interval = 50}
-    Private ReadOnly answer As DialogResult
+    Private ReadOnly answers As Queue(Of DialogResult)
+    Private lastDialog As Form = Nothing
     Public Title As String = Nothing
+    Public ReadOnly Titles As New List(Of String)
 
-    Public Sub New(ByVal result As DialogResult)
-        answer = result
+    Public Sub New(ByVal ParamArray results As DialogResult())
+        answers = New Queue(Of DialogResult)(results)
         tmr.Start()
     End Sub
 
     Private Sub tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr.Tick
         For Each f As Form In Application.OpenForms
-            If f.Modal Then
-                Dim button As Button = findButton(f)
+            If f.Modal AndAlso f IsNot lastDialog AndAlso f.Visible Then
+                Dim button As Button = findButton(f, answers.Peek())
                 If button IsNot Nothing Then
-                    tmr.Stop()
+                    answers.Dequeue()
+                    If answers.Count = 0 Then tmr.Stop()
+                    lastDialog = f
                     Title = f.Text
+                    Titles.Add(f.Text)
                     button.PerformClick()
                     Return
                 End If
@@ -59,13 +70,58 @@ Public Class ModalAnswer
         Next
     End Sub
 
-    Private Function findButton(ByVal parent As Control) As Button
+    Private Function findButton(ByVal parent As Control, ByVal answer As DialogResult) As Button
         For Each c As Control In parent.Controls
             ' Mono's message box buttons carry their answer in their text alone.
             If TypeOf c Is Button AndAlso (CType(c, Button).DialogResult = answer OrElse c.Text.Replace("&", "") = answer.ToString()) Then Return CType(c, Button)
-            Dim inner As Button = findButton(c)
+            Dim inner As Button = findButton(c, answer)
             If inner IsNot Nothing Then Return inner
         Next
         Return Nothing
     End Function
 End Class
+
+' The program's own pieces, reached as its code reaches them: the main window is the default
+' instance that My.Forms gives, and Friend members are read by name.
+Public Module Program
+    Public ReadOnly Property SynergyAssembly As Reflection.Assembly
+        Get
+            Return GetType(com.galdalor.pelnevan.synergy.framework.frmMainSynergy).Assembly
+        End Get
+    End Property
+
+    Public Function MainWindow() As Form
+        Dim forms As Object = SynergyAssembly.GetType("com.galdalor.pelnevan.synergy.framework.My.MyProject").GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Return CType(forms.GetType().GetProperty("frmMainSynergy").GetValue(forms), Form)
+    End Function
+
+    Public Function Member(ByVal obj As Object, ByVal strName As String) As Object
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim pi As Reflection.PropertyInfo = obj.GetType().GetProperty(strName, flags)
+        If pi IsNot Nothing Then Return pi.GetValue(obj)
+        Return obj.GetType().GetField(strName, flags).GetValue(obj)
+    End Function
+
+    ' Runs the main window as the program does, answering the start-up dialogs in turn; once
+    ' they are answered, act runs on the window, which is then closed.
+    Public Sub RunMainWindow(ByVal answers As DialogResult(), ByVal act As Action(Of Form))
+        com.galdalor.pelnevan.synergy.common.RegistryUtil.setFileAssociations()
+        Dim main As Form = MainWindow()
+        Dim answer As New ModalAnswer(answers)
+        Dim tmr As New Timer With {.Interval = 300}
+        Dim actRan As Boolean = False
+        AddHandler tmr.Tick, Sub(sender, e)
+                                 If answer.Titles.Count < answers.Length OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Modal) Then Return
+                                 tmr.Stop()
+                                 If Not main.IsDisposed Then
+                                     act(main)
+                                     actRan = True
+                                     main.Close()
+                                 End If
+                             End Sub
+        tmr.Start()
+        Application.Run(main)
+        AppDomain.CurrentDomain.SetData("dialogs", String.Join("|", answer.Titles))
+        AppDomain.CurrentDomain.SetData("closed", main.IsDisposed AndAlso Not actRan)
+    End Sub
+End Module

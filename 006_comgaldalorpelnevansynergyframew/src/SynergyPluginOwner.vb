@@ -103,7 +103,7 @@ Public Class SynergyPluginOwner
         ' Checks each of the add-in's license keys in turn by looking it up in getLicenses,
         ' and stops at the first one whose features string names the feature.
         For Each strLicenseKey As String In alLicenseKeys
-            strFeatures = CType(lm.getLicenses.Item(strLicenseKey), License).features
+            strFeatures = CType(lm.getLicenses.Item(strLicenseKey), ProductLicenseInfo).features
             If Not strFeatures Is Nothing AndAlso strFeatures.Length > 0 Then
                 ' InStr tests for a substring, so featureName "Export" is found in features
                 ' "ExportPDF;Import" and gives True; a Nothing or empty features string is
@@ -136,7 +136,7 @@ Public Class SynergyPluginOwner
         Return (strValue)
     End Function
 
-    Public Function getProfileString(ByVal strSection As String, ByVal strKey As String, ByVal strDefault As String) As String
+    Public Function getProfileString(ByVal strSection As String, ByVal strKey As String, ByVal strDefault As String) As String Implements ISynergyPluginOwner.getProfileString
         ' strDefault is handed to getValue as the fallback and the result is cast to String.
         Return CType(synSettings.getValue(strSection, strKey, strDefault), String)
     End Function
@@ -220,10 +220,10 @@ Public Class SynergyPluginOwner
     End Function
 
     Public Function getFrameworkContext() As ISynergyPluginOwner.FrameworkContext Implements ISynergyPluginOwner.getFrameworkContext
-        Dim context As ISynergyPluginOwner.FrameworkContext = com.galdalor.pelnevan.synergy.pluginAPI.ISynergyPluginOwner.FrameworkContext.Undefined
+        Dim context As ISynergyPluginOwner.FrameworkContext = com.galdalor.pelnevan.synergy.pluginAPI.ISynergyPluginOwner.FrameworkContext.UNKNOWN
 
         ' Maps the edition name in PublicSynergyContext to the enum; any value other than the
-        ' three listed strings, including Nothing, leaves Undefined.
+        ' three listed strings, including Nothing, leaves UNKNOWN.
         Select Case PublicSynergyContext
             Case "Internal"
                 context = ISynergyPluginOwner.FrameworkContext.Internal

@@ -3,6 +3,14 @@ Imports com.galdalor.pelnevan.synergy.common.modAppUtil
 Imports com.galdalor.pelnevan.synergy.database.modXmlSynergy
 Public Class frmCheckforUpdates
 
+    Public Sub New()
+        MyBase.New(Nothing, Nothing)
+    End Sub
+
+    Protected Overrides Sub initializeForm()
+        InitializeComponent()
+    End Sub
+
     ''' <summary>
     ''' Each close lowers the shared CounterCheckforUpdates by one, so anything that raises it on
     ''' opening stays balanced.

@@ -40,19 +40,19 @@ Public Class frmCommandBar
         link.Enabled = plugin.isPluginEnabled()
         ' A category with no case here leaves the link returned but attached to no section.
         Select Case plugin.getCommandLinkCategory()
-            Case SynergyPluginCategory.MyPortfolio
+            Case SynergyPluginCategory.PORTFOLIO
                 link.Parent = cgpnlPortfolio
                 cgpnlPortfolio.Controls.Add(link)
             Case SynergyPluginCategory.Reference
                 link.Parent = cgpnlReference
                 cgpnlReference.Controls.Add(link)
-            Case SynergyPluginCategory.CapacityModeling
+            Case SynergyPluginCategory.CAPACITY_MODELING
                 link.Parent = cgpnlModeling
                 cgpnlModeling.Controls.Add(link)
-            Case SynergyPluginCategory.EnvironmentalModeling
+            Case SynergyPluginCategory.ENV_MODELING
                 link.Parent = cgpnlEnvironmental
                 cgpnlEnvironmental.Controls.Add(link)
-            Case SynergyPluginCategory.PerformanceModeling
+            Case SynergyPluginCategory.PERF_MODELING
                 link.Parent = cgpnPerformanceSizing
                 cgpnPerformanceSizing.Controls.Add(link)
             Case SynergyPluginCategory.Designers

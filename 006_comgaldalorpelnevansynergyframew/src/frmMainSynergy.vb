@@ -250,7 +250,7 @@ Public Class frmMainSynergy
 
     ''' <summary>
     ''' Places a form according to pnlMainWnd.DocumentStyle: as an MDI child in SystemMdi, otherwise
-    ''' docked into pnlMainWnd. Load switches the style to DockingMdi before any form is shown, so
+    ''' docked into pnlMainWnd. Load switches the style to DockingWindow before any form is shown, so
     ''' the docking branches are the normal path. IsSubclassOf is false for the exact type itself,
     ''' so a plain SynergyForm or DockContent instance falls to the next branch.
     ''' </summary>
@@ -355,7 +355,7 @@ Public Class frmMainSynergy
         End If
 
         ' Initialize our primary UI docking pane and placement for the menu root nodes.
-        pnlMainWnd.DocumentStyle = DocumentStyle.DockingMdi
+        pnlMainWnd.DocumentStyle = DocumentStyle.DockingWindow
         pnlMainWnd.ShowDocumentIcon = True
 
         ' Initialize our plug-ins from the SynergyPluginManager.
@@ -364,7 +364,8 @@ Public Class frmMainSynergy
         ' Every plug-in is offered to addPlugin, which skips invisible ones; licensing
         ' registration below happens whether or not the plug-in is visible.
         For Each plugin As ISynergyPlugin In pluginManager.getPlugins
-            ' Add to the main synergy form
+            ' Start it with the framework as its owner, then add it to the main synergy form.
+            plugin.startPlugin(SynergyPluginOwner.getInstance())
             Me.addPlugin(plugin)
             If plugin.isPluginLicensed() Then
                 licenseMgrResult = LicenseMgr.addProduct(plugin.getLicensingId, plugin.getLicensingName,
@@ -377,8 +378,10 @@ Public Class frmMainSynergy
             End If
         Next plugin
 
-        ' Create a SynergyDockPaneFactory and attach it to the Docking Panel Extender.
-        pnlMainWnd.Extender.DockPaneFactory = New SynergyDockPaneFactory(pnlMainWnd.Extender.DockPaneFactory)
+        ' Create a SynergyDockPaneFactory and attach it to the Docking Panel Extender, which sits
+        ' on the panel's theme.
+        pnlMainWnd.Theme = New SynergyDockTheme()
+        pnlMainWnd.Theme.Extender.DockPaneFactory = New SynergyDockPaneFactory(pnlMainWnd.Theme.Extender.DockPaneFactory)
 
         ' Add the Command Bar.
         frmCommandBarPane.AdjustCollapsingGroupPanels()
@@ -442,13 +445,13 @@ Public Class frmMainSynergy
                 Case SynergyPluginCategory.MODELING
                     item = ModelingToolStripMenuItem1.DropDownItems _
                            .Add(plugin.getMenuItemText, plugin.getMenuItemBitmap, plugin.getMenuItemHandler)
-                Case SynergyPluginCategory.MODELING_CAPACITY
+                Case SynergyPluginCategory.CAPACITY_MODELING
                     item = CapacityModelingToolStripMenuItem.DropDownItems _
                            .Add(plugin.getMenuItemText, plugin.getMenuItemBitmap, plugin.getMenuItemHandler)
-                Case SynergyPluginCategory.MODELING_ENVIRONMENTAL
+                Case SynergyPluginCategory.ENV_MODELING
                     item = EnvironmentalModelingToolStripMenuItem1.DropDownItems _
                            .Add(plugin.getMenuItemText, plugin.getMenuItemBitmap, plugin.getMenuItemHandler)
-                Case SynergyPluginCategory.MODELING_PERFORMANCE
+                Case SynergyPluginCategory.PERF_MODELING
                     item = PerformanceSizingToolStripMenuItem.DropDownItems _
                            .Add(plugin.getMenuItemText, plugin.getMenuItemBitmap, plugin.getMenuItemHandler)
                 Case SynergyPluginCategory.DESIGNERS

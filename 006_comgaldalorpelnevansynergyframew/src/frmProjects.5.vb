@@ -9,11 +9,6 @@ Imports com.galdalor.pelnevan.synergy.licensing
 Partial Public Class frmProjects
     Inherits com.galdalor.pelnevan.synergy.pluginAPI.SynergyForm
 
-    ''' <summary>
-    ''' Address used for publishing only when bDeveloperFlag is set; otherwise the web reference
-    ''' keeps its own default Url.
-    ''' </summary>
-    Const URL_PUBLISH_DEV_SERVER As String = "http://publishtest.example/raptor/RaptorServices"
 
     'Add Appointment to Project
 

@@ -8,10 +8,6 @@ Imports com.galdalor.pelnevan.synergy.common
 
 Partial Public Class frmProjects
     Inherits com.galdalor.pelnevan.synergy.pluginAPI.SynergyForm
-#Region "Constants"
-    Private Const URL_ENV_LIB_PRODUCTION As String = "http://tool.example/RulesProcessor/elSearch.htm"
-    Private Const URL_ENV_LIB_DEV As String = "http://test.example/RulesProcessor/elSearch.htm"
-#End Region
 
 #Region "Methods - Solution and Data Nodes"
     ''' <summary>

@@ -64,7 +64,7 @@ Partial Public Class frmProjects
     Private WithEvents btnExpand As ICreate.Controls.Bars.ButtonBarButton
     Private WithEvents btnCollapse As ICreate.Controls.Bars.ButtonBarButton
     Private WithEvents btnPrint As ICreate.Controls.Bars.ButtonBarButton
-    Private WithEvents btnSave As ICreate.Controls.Bars.ButtonBarButton
+    Friend WithEvents btnSave As ICreate.Controls.Bars.ButtonBarButton
     Private WithEvents ButtonBarSeparator1 As ICreate.Controls.Bars.ButtonBarSeparator
     ''' <summary>
     ''' btnPublish and btnEnvLibrary sit on the same bar as the print and save buttons, after

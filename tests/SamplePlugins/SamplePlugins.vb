@@ -33,6 +33,10 @@ Public Class ZetaPlugin
         Return "Zeta"
     End Function
 
+    Public Overrides Function isPluginLicensed() As Boolean
+        Return True
+    End Function
+
     Public Overrides Function getCommandLinkOrder() As Integer
         Return 5
     End Function

@@ -1,0 +1,115 @@
+Imports com.galdalor.pelnevan.synergy.framework
+Imports WeifenLuo.WinFormsUI.Docking
+
+' Scenarios run by EntryPoint.Main in an AppDomain whose entry assembly is this one, so the
+' program finds its plugins folder; each reports what it saw through AppDomain data.
+
+Public Class LicenceCheckScenario
+    ' args(1): the answers to the start-up dialogs, e.g. "Yes,Cancel".
+    Public Shared Sub Run(ByVal args As String())
+        Dim answers As DialogResult() = Array.ConvertAll(args(1).Split(","c), Function(a) CType([Enum].Parse(GetType(DialogResult), a), DialogResult))
+        RunMainWindow(answers, Sub(main)
+                                   ' A licensed plug-in without a key does not open; No declines the request.
+                                   Dim refusal As New ModalAnswer(DialogResult.No)
+                                   AppDomain.CurrentDomain.SetData("pluginOpened", CType(SynergyPluginManager.findPlugin("sample.Zeta"), SynergyPlugin).openNewForm() IsNot Nothing)
+                                   AppDomain.CurrentDomain.SetData("refusal", refusal.Title)
+                               End Sub)
+    End Sub
+End Class
+
+Public Class MainWindowScenario
+    Public Shared Sub Run(ByVal args As String())
+        Dim data As AppDomain = AppDomain.CurrentDomain
+        RunMainWindow({DialogResult.Yes, DialogResult.OK},
+            Sub(main)
+                Dim tools As ToolStripMenuItem = CType(Member(main, "ToolsToolStripMenuItem"), ToolStripMenuItem)
+                data.SetData("toolsMenu", String.Join(",", tools.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text)))
+                Dim commandBar As Form = CType(Member(main, "frmCommandBarPane"), Form)
+                Dim cgpnlTools As Control = commandBar.Controls.Find("cgpnlTools", True)(0)
+                data.SetData("toolsLinks", String.Join(",", cgpnlTools.Controls.Cast(Of Control)().OrderBy(Function(c) c.Top).Select(Function(c) c.Text)))
+                data.SetData("products", String.Join(",", LicenseManager.getInstance().getProducts().Select(Function(p) p.productName)))
+                data.SetData("started", CType(SynergyPluginManager.findPlugin("sample.Mu"), SynergyPlugin).getFrameworkContext().ToString())
+
+                ' Help: Tips and Technical Support dock as documents; the tab menu closes them.
+                Dim panel As DockPanel = CType(Member(main, "pnlMainWnd"), DockPanel)
+                CType(Member(main, "TipsToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                CType(Member(main, "TechnicalSupportToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                data.SetData("documents", String.Join(",", panel.Documents.Cast(Of Form)().Select(Function(f) f.Text)))
+                Dim active As SynergyForm = CType(panel.ActiveDocumentPane.ActiveContent, SynergyForm)
+                active.mnuCloseAllButThis.PerformClick()
+                data.SetData("afterCloseAllButThis", String.Join(",", panel.Documents.Cast(Of Form)().Select(Function(f) f.Text)))
+                active.mnuCloseAllTabs.PerformClick()
+                data.SetData("afterCloseAll", panel.Documents.Count())
+
+                ' Window > Command Bar hides and shows the command bar.
+                Dim mnuCommandBar As ToolStripMenuItem = CType(Member(main, "mnuCommandBar"), ToolStripMenuItem)
+                mnuCommandBar.PerformClick()
+                data.SetData("commandBarHidden", Not commandBar.Visible)
+                mnuCommandBar.PerformClick()
+                data.SetData("commandBarShown", commandBar.Visible)
+
+                ' Status bar messages come through the plug-in owner.
+                Dim status As ToolStripStatusLabel = CType(Member(main, "ToolStripStatusLabel3"), ToolStripStatusLabel)
+                SynergyPluginOwner.getInstance().setStatusMessage("Designing")
+                data.SetData("status", status.Text)
+                SynergyPluginOwner.getInstance().clearStatusMessage()
+                data.SetData("statusCleared", status.Text)
+
+                ' Help > About is a dialog.
+                Dim about As New ModalAnswer(DialogResult.OK)
+                CType(Member(main, "AboutSynergyToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                data.SetData("about", about.Title)
+                main.SetDesktopBounds(40, 30, 900, 700)
+            End Sub)
+        data.SetData("position", SynergySettings.Instance.getValue("Startup", "Position", Nothing))
+    End Sub
+End Class
+
+Public Class FrameworkTests
+
+    <Fact>
+    Public Sub WithoutAKeyNoClosesTheProgram()
+        InEntryDomain(Sub(domain)
+                          Assert.True(CBool(domain.GetData("closed")))
+                          Assert.Equal("Synergy License", domain.GetData("dialogs"))
+                      End Sub, "LicenceCheckScenario", "No")
+    End Sub
+
+    <Fact>
+    Public Sub WithoutAKeyYesThenCancelClosesTheProgram()
+        InEntryDomain(Sub(domain)
+                          Assert.True(CBool(domain.GetData("closed")))
+                          Assert.Equal("Synergy License|Options", domain.GetData("dialogs"))
+                      End Sub, "LicenceCheckScenario", "Yes,Cancel")
+    End Sub
+
+    <Fact>
+    Public Sub WithoutAKeyYesThenOkGoesOnUnlicensed()
+        InEntryDomain(Sub(domain)
+                          Assert.False(CBool(domain.GetData("closed")))
+                          Assert.Equal("Synergy License|Options", domain.GetData("dialogs"))
+                          Assert.False(CBool(domain.GetData("pluginOpened")))
+                          Assert.Equal("License Required", domain.GetData("refusal"))
+                      End Sub, "LicenceCheckScenario", "Yes,OK")
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowJobs()
+        InEntryDomain(Sub(domain)
+                          Assert.Equal("Check for Software Updates,User Context,Options...,Mu,Alpha,Zeta", domain.GetData("toolsMenu"))
+                          Assert.EndsWith("Mu,Alpha,Zeta", CStr(domain.GetData("toolsLinks")))
+                          Assert.Equal("Synergy,sample.Zeta", domain.GetData("products"))
+                          Assert.Equal("UNKNOWN", domain.GetData("started"))
+                          Assert.Equal("Tips,Technical Support", domain.GetData("documents"))
+                          Assert.Equal("Technical Support", domain.GetData("afterCloseAllButThis"))
+                          Assert.Equal(0, domain.GetData("afterCloseAll"))
+                          Assert.True(CBool(domain.GetData("commandBarHidden")))
+                          Assert.True(CBool(domain.GetData("commandBarShown")))
+                          Assert.Equal("Designing", domain.GetData("status"))
+                          Assert.Equal("Ready", domain.GetData("statusCleared"))
+                          Assert.Equal("About Synergy", domain.GetData("about"))
+                          Assert.Equal("40,30,900,700", domain.GetData("position"))
+                      End Sub, "MainWindowScenario")
+    End Sub
+
+End Class
