@@ -113,3 +113,68 @@ Public Class FrameworkTests
     End Sub
 
 End Class
+
+Public Class StartupScenario
+    ' Runs the program's start-up steps with the arguments args(1..) as a first launch.
+    Public Shared Sub Run(ByVal args As String())
+        Dim app As Object = Activator.CreateInstance(SynergyAssembly.GetType("com.galdalor.pelnevan.synergy.framework.My.MyApplication"), True)
+        Dim arguments As New ObjectModel.ReadOnlyCollection(Of String)(args.Skip(1).ToList())
+        app.GetType().GetMethod("OnInitialize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(app, New Object() {arguments})
+        Dim queue As ArrayList = CType(Member(MainWindow(), "arrImportQueueFiles"), ArrayList)
+        AppDomain.CurrentDomain.SetData("developer", modCommon.bDeveloperFlag)
+        AppDomain.CurrentDomain.SetData("queue", String.Join(",", queue.Cast(Of String)()))
+        AppDomain.CurrentDomain.SetData("splash", Application.OpenForms.OfType(Of frmSplashScreen)().Any())
+        AppDomain.CurrentDomain.SetData("licensing", TypeOf SynergyPluginCommon.Licensing Is LicensingHandler)
+    End Sub
+End Class
+
+Public Class StartupTests
+
+    <Fact>
+    Public Sub SwitchesSetDeveloperModeAndOtherArgumentsAreQueued()
+        InEntryDomain(Sub(domain)
+                          Assert.True(CBool(domain.GetData("developer")))
+                          Assert.Equal("a.clv,b.eldata", domain.GetData("queue"))
+                          Assert.True(CBool(domain.GetData("splash")))
+                          Assert.True(CBool(domain.GetData("licensing")))
+                      End Sub, "StartupScenario", "a.clv", "-DEV", "b.eldata")
+        InEntryDomain(Sub(domain) Assert.False(CBool(domain.GetData("developer"))), "StartupScenario", "-dev", "-nodev")
+    End Sub
+
+    <Fact>
+    Public Sub PluginOwnerServices()
+        Dim owner As SynergyPluginOwner = SynergyPluginOwner.getInstance()
+        Dim plugin As New TestPlugin
+        Assert.True(owner.writeProfileString(plugin, "Path", "C:\Out"))
+        Assert.True(owner.writeProfileInteger(plugin, "Count", 3))
+        Assert.True(owner.writeProfileBoolean(plugin, "Advanced", True))
+        Assert.Equal("C:\Out", owner.getProfileString(plugin, "Path", "x"))
+        Assert.Equal(3, owner.getProfileInteger(plugin, "Count", 0))
+        Assert.True(owner.getProfileBoolean(plugin, "Advanced", False))
+        Assert.Equal("fallback", owner.getProfileString(New SamplePluginStandIn, "Path", "fallback"))
+
+        SynergySettings.Instance.setValue("Public", "Region", "EMEA")
+        Assert.Equal("EMEA", owner.getProfileString(CType(Nothing, ISynergyPlugin), "Region", "x"))
+
+        modCommon.PublicSynergyContext = "Partner"
+        Assert.Equal(ISynergyPluginOwner.FrameworkContext.PARTNER, owner.getFrameworkContext())
+        modCommon.PublicSynergyContext = "Elsewhere"
+        Assert.Equal(ISynergyPluginOwner.FrameworkContext.UNKNOWN, owner.getFrameworkContext())
+        modCommon.bDeveloperFlag = True
+        Assert.True(owner.isDevelopmentMode())
+        modCommon.bDeveloperFlag = False
+
+        Dim strMarker As String = Guid.NewGuid().ToString()
+        Assert.True(owner.logPluginMetricData(plugin, 7, strMarker))
+        Assert.Contains("test.plugin" & vbTab & "101" & vbTab & "7" & vbTab & strMarker, IO.File.ReadAllText(com.galdalor.pelnevan.synergy.metrics.SynergyMetricsLog.LogFile))
+    End Sub
+
+    ' A second plug-in, to show that each plug-in has its own INI section.
+    Private Class SamplePluginStandIn
+        Inherits TestPlugin
+        Public Overrides Function getPluginId() As String
+            Return "test.other"
+        End Function
+    End Class
+
+End Class

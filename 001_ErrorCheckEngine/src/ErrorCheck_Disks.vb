@@ -79,12 +79,12 @@ Module ErrorCheck_Disks
         Dim Ideal_Spare_Count As Long
         'Get DDSpareRatio based on connectivity type
         Select Case GetDiskConnectivityType(DiskType)
-            Case DiskConnectivityType.SATA
+            Case DiskConnectivityType.ATA
                 DDSpareRatio = CLng(getApplicationSetting("SparesRatioSATA"))
-            Case DiskConnectivityType.FibreChannel
+            Case DiskConnectivityType.FC
                 DDSpareRatio = CLng(getApplicationSetting("SparesRatioFC"))
             Case DiskConnectivityType.SAS
-                DDSpareRatio = CLng(getApplicationSetting("SparesRatioSAS"))
+                DDSpareRatio = CLng(getApplicationSetting("SpareRatioSAS"))
         End Select
 
         'Make sure we aren't dividing by 0

@@ -813,7 +813,7 @@ NextRow:
 		End If
 	End Function
 
-	Public Function GetQtreeNameByID(ByVal QtreeID As Long) As Long
+	Public Function GetQtreeNameByID(ByVal QtreeID As Long) As String
 		Dim row As FilerDataSet.QtreeRow
 		row = ASPEN_Globals.FilerDS.Qtree.FindByQtreeID(QtreeID)
 		If row IsNot Nothing Then

@@ -56,7 +56,7 @@ Public Module NASAW_Utils
 
         newAggregateRow.Name = Name
         newAggregateRow.FilerID = FilerID
-        If DiskCount <= 0 Then newAggregateRow.Disks = DiskCount
+        If DiskCount > 0 Then newAggregateRow.Disks = DiskCount
         ' RAID type is always RAID-DP for aggregates made here, and DiskSize, a disk model name,
         ' is stored in DiskType.
         newAggregateRow.RAIDType = "RAID-DP"
