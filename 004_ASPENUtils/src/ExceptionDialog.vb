@@ -40,7 +40,7 @@ Public Class ExceptionDialog
         ' Made of the assembly version, a blank line, the summary text, another blank line, then
         ' the stack trace.
         subject = "ASPEN Version: " & ver.ToString & newLine & newLine & TextBox_Summary.Text & newLine & newLine & TextBox_StackTrace.Text.ToString
-
+        Process.Start("mailto:" & emailAddress & "?subject=" & subject)
 
         Me.Close()
     End Sub

@@ -753,6 +753,7 @@ Public Class SDSMetricsLog
         Get
             SyncLock (lckInstance)
                 If smlInstance Is Nothing Then
+                    smlInstance = New SDSMetricsLog
                 End If
                 Instance = smlInstance
             End SyncLock
