@@ -7,6 +7,7 @@ Public Class RecordingOwner
     Implements ISynergyPluginOwner
 
     Public ReadOnly Shown As New List(Of Form)
+    Public ReadOnly Metrics As New List(Of String)
     Public LicenseRequests As Integer = 0
 
     Public Sub showForm(ByVal theForm As Form) Implements ISynergyPluginOwner.showForm
@@ -60,7 +61,8 @@ Public Class RecordingOwner
         Return ISynergyPluginOwner.FrameworkContext.UNKNOWN
     End Function
     Public Function logPluginMetricData(ByVal plugin As ISynergyPlugin, ByVal nPluginMetricSubCode As Integer, ByVal strData As String) As Boolean Implements ISynergyPluginOwner.logPluginMetricData
-        Return False
+        Metrics.Add(plugin.getPluginId() & ":" & nPluginMetricSubCode & ":" & strData)
+        Return True
     End Function
 End Class
 
