@@ -70,6 +70,11 @@ Public Class ModalAnswer
         Next
     End Sub
 
+    ' Stops answering, so no later dialog is answered by this one.
+    Public Sub Done()
+        tmr.Stop()
+    End Sub
+
     Private Function findButton(ByVal parent As Control, ByVal answer As DialogResult) As Button
         For Each c As Control In parent.Controls
             ' Mono's message box buttons carry their answer in their text alone.

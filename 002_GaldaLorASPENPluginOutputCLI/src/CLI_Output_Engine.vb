@@ -67,7 +67,7 @@ Public Module CLI_Output_Engine
             'logging SDS metrics
             Try
                 ' Only MissingMethodException is caught here; it gets the upgrade message.
-                SDSMetricsLog.logSDSMetrics(SDSMetricsLog.SDSFunctions.CLI)
+                SDSMetricsLog.logSDSMetrics(MetricCode.SDS_CLIOutput)
             Catch ex As MissingMethodException
                 MsgBox("Some of the functions in SDS have to be disabled since your GaldaLor Synergy is out of date. To fully utilize all of the SDS functions, you need upgrade your GaldaLor Synergy to 2.2.0.4 or above.")
             End Try

@@ -23,6 +23,7 @@ Public Class frmStorageDesignStudio
         Controls.Add(tsJobs)
         addJob("Open Design...", AddressOf chooseDesign)
         addJob("Error Check", AddressOf runErrorCheck)
+        addJob("CLI Scripts", AddressOf GaldaLor.ASPEN.Plugin_Output_CLI.CLI_Output_Engine.DoAllOutput)
         addJob("Email Project", AddressOf ASPEN_Util.EmailProject)
     End Sub
 
