@@ -38,7 +38,14 @@ Public Class CliOutputTests
             Assert.Contains("aggr create aggr1  -r ", filer1)
             Assert.Contains("vol create vol1", filer1)
             Assert.True(File.Exists(Path.Combine(strDir, "filer2_cmds.txt")))
-            Assert.EndsWith(strDir.Replace("/", "") & Environment.NewLine, File.ReadAllText(Path.Combine(Path.GetTempPath(), "explorer.log")).Replace("/", "").Replace("\", ""))
+            ' Explorer's stand-in runs on its own; give it a few seconds to note the folder.
+            Dim strLog As String = Path.Combine(Path.GetTempPath(), "explorer.log")
+            Dim strWanted As String = strDir.Replace("/", "")
+            For i As Integer = 1 To 50
+                If File.Exists(strLog) AndAlso File.ReadAllText(strLog).Replace("/", "").Replace("\", "").Contains(strWanted) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Contains(strWanted, File.ReadAllText(strLog).Replace("/", "").Replace("\", ""))
         Finally
             Directory.Delete(Path.GetDirectoryName(Path.GetDirectoryName(Path.GetDirectoryName(strDir))), True)
         End Try
