@@ -47,6 +47,8 @@ Public Class ModalAnswer
     Private lastDialog As Form = Nothing
     Public Title As String = Nothing
     Public ReadOnly Titles As New List(Of String)
+    ' Fills in the dialog's fields before it is answered.
+    Public Fill As Action(Of Form) = Nothing
 
     Public Sub New(ByVal ParamArray results As DialogResult())
         answers = New Queue(Of DialogResult)(results)
@@ -63,6 +65,7 @@ Public Class ModalAnswer
                     lastDialog = f
                     Title = f.Text
                     Titles.Add(f.Text)
+                    If Fill IsNot Nothing Then Fill(f)
                     button.PerformClick()
                     Return
                 End If
@@ -96,9 +99,19 @@ Public Module Program
     End Property
 
     Public Function MainWindow() As Form
-        Dim forms As Object = SynergyAssembly.GetType("com.galdalor.pelnevan.synergy.framework.My.MyProject").GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
-        Return CType(forms.GetType().GetProperty("frmMainSynergy").GetValue(forms), Form)
+        Return DefaultForm("frmMainSynergy")
     End Function
+
+    ' The program's default instance of a form (My.Forms).
+    Public Function DefaultForm(ByVal strName As String) As Form
+        Dim forms As Object = SynergyAssembly.GetType("com.galdalor.pelnevan.synergy.framework.My.MyProject").GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Return CType(forms.GetType().GetProperty(strName).GetValue(forms), Form)
+    End Function
+
+    ' Runs a form's own event handler, as its button would.
+    Public Sub Handle(ByVal obj As Object, ByVal strHandler As String)
+        obj.GetType().GetMethod(strHandler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(obj, New Object() {Nothing, EventArgs.Empty})
+    End Sub
 
     Public Function Member(ByVal obj As Object, ByVal strName As String) As Object
         Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance

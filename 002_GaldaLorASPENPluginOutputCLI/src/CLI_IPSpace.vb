@@ -45,14 +45,13 @@ Module CLI_IPSpace
             If isRow.Name = "default-ipspace" Then Continue For
 
             command = "ipspace assign " & isRow.Name & " "
+            hostname = DBHelper.GetHostnamebyFilerID(isRow.FilerID)
+            filename = hostname + "_cmds.txt"
 
             ' Each interface whose FilerID and IPSpaceID both match is appended, e.g. e0a and e0b
             ' give "ipspace assign ips1 e0a e0b "; if interfaces exist but none match, the line is
             ' written with no names.
             For Each niRow As FilerDataSet.NetworkInterfaceRow In FilerDS.NetworkInterface
-
-                hostname = DBHelper.GetHostnamebyFilerID(isRow.FilerID)
-                filename = hostname + "_cmds.txt"
 
                 If isRow.FilerID = niRow.FilerID And isRow.IPSpaceID = niRow.IPSpaceID Then
                     command = command & niRow.Name & " "

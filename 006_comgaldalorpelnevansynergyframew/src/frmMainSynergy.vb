@@ -136,10 +136,11 @@ Public Class frmMainSynergy
             bSkipNetworkContextCheck = settings.getValue("Startup", "bSkipNetworkContextCheck", False)
             bShowNews = settings.getValue("Startup", "bShowNews", True)
             bShowTips = settings.getValue("Startup", "bShowTips", True)
+            SetContext(bSkipNetworkContextCheck)
 
             ' Both branches write the same first label; the second label only changes wording
             ' depending on whether detection was skipped, and in both cases reports
-            ' modCommon.PublicSynergyContext as already set elsewhere.
+            ' modCommon.PublicSynergyContext as SetContext just set it.
             If (Not bSkipNetworkContextCheck) Then
                 ToolStripStatusLabel1.Text = ("Copyright © 2008  GaldaLor Inc.  All rights reserved.                    ")
                 ToolStripStatusLabel2.Text = "User Context Detected: " & modCommon.PublicSynergyContext

@@ -57,14 +57,21 @@ Public Class frmPartnerCenter
      
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         WebBrowser1.Document.Window.ScrollTo(0, 200)
+        pageCompleted(WebBrowser1.DocumentText, Function() WebBrowser1.Document.Body.OuterText)
+    End Sub
+
+    ''' <summary>
+    ''' Follows a page the browser completed: its HTML, and its body text, read only when needed.
+    ''' </summary>
+    Friend Sub pageCompleted(ByVal strDocumentText As String, ByVal bodyText As Func(Of String))
         If pbPartnerCenterDetectedTrue.Visible = False Then
             WebBrowser1.Visible = True
         End If
-        If WebBrowser1.DocumentText.Contains("<HTML><HEAD><TITLE>GaldaLor Login Page</TITLE>") Then
+        If strDocumentText.Contains("<HTML><HEAD><TITLE>GaldaLor Login Page</TITLE>") Then
             pbPartnerCenterDetectedTrue.Visible = True
             lblPartnerCenterDetected.Text = "Partner Center Detected"
         End If
-        If WebBrowser1.DocumentText.Contains("<title>NOW - Reseller and Partner Index</title>") Then
+        If strDocumentText.Contains("<title>NOW - Reseller and Partner Index</title>") Then
             pbPartnerCenterDetectedTrue.Visible = True
             lblPartnerCenterDetected.Text = "Partner Center Detected"
 
@@ -83,7 +90,7 @@ Public Class frmPartnerCenter
         If pblPartnerCenterAuthenticatedTrue.Visible = True Then
             Try
                 Dim PartnerCenterContent_raw As String
-                PartnerCenterContent_raw = WebBrowser1.Document.Body.OuterText
+                PartnerCenterContent_raw = bodyText()
                 PartnerCenterContent_raw = PartnerCenterContent_raw.Replace("-", "")
                 PartnerCenterContent_raw = PartnerCenterContent_raw.Replace(" ", "")
                 PartnerCenterContent_raw = PartnerCenterContent_raw.Replace(ControlChars.NewLine, "")
