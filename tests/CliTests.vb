@@ -205,9 +205,7 @@ Public Class CliCommandRuleTests
                       "conf t", "fcalias name STO_filer1_0c vsan 10", "member pwwn 50:0a:09:81:00:00:00:01", "exit",
                       "fcalias name SRV_host1_hba0 vsan 10", "member pwwn 10:00:00:00:c9:00:00:01", "exit", "end"}, scripts.Files("mds1_switchconfig.txt"))
         Dim zoning As String() = scripts.Files("mds1_zoning.txt")
-        Assert.Equal("conf t", zoning.First())
-        Assert.StartsWith("zone name z_host1", zoning(1))
-        Assert.Equal({"exit", "end"}, zoning.Skip(zoning.Length - 2).ToArray())
+        Assert.Equal({"conf t", "zone name z_host1 vsan 10", "member fcalias SRV_host1_hba0", "member fcalias STO_filer1_0c", "exit", "end"}, zoning)
     End Sub
 
     ' Brocade: one alicreate per connected port, one zonecreate listing the zone's members.

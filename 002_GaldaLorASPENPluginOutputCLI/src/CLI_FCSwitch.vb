@@ -144,8 +144,9 @@ Module CLI_FCSwitch
                 ' …"a, then …"a; b, and the closing quote completes it as zonecreate "Z", "a; b".
                 cmd = "zonecreate """ & oZoneRow.Name & """, """
             ElseIf DBHelper.IsCiscoSwitch(oZoneRow.SwitchID) Then
-                ' fcalias name A_linux2_HBA vsan 1
-                cmd = "zone name " & oZoneRow.Name & "vsan "
+                ' zone name A vsan 1, the VSAN of the port its first member is wired to
+                Dim zoneMembers() As DataRow = ASPEN_Globals.FilerDS.ZoneMember.Select("ZoneID = " & oZoneRow.ZoneID)
+                cmd = "zone name " & oZoneRow.Name & " vsan " & If(zoneMembers.Length > 0, DBHelper.GetVSAN(zoneMembers(0)("MemberID"), zoneMembers(0)("MemberType")), 1)
                 ' The fcalias-style zone line is written right away instead of being accumulated.
                 CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
             End If
@@ -169,11 +170,8 @@ Module CLI_FCSwitch
                     ' members and never before the first one.
                     cmd = cmd & IIf(iCounter <> 1, "; ", "") & DBHelper.CreateSANAlias(oZoneMemberRow.MemberID, oZoneMemberRow.MemberType)
                 ElseIf DBHelper.IsCiscoSwitch(oZoneRow.SwitchID) Then
-                    ' Zonemember Definition for Cisco
-                    ' zone name zone5 vsan 1 
-                    cmd = "zone name " & oZoneRow.Name & "vsan "
-                    ' For fcalias-style switches, the same zone-name line is written once per
-                    ' member.
+                    ' Zonemember Definition for Cisco: member fcalias A_linux2_HBA
+                    cmd = "member fcalias " & DBHelper.CreateSANAlias(oZoneMemberRow.MemberID, oZoneMemberRow.MemberType)
                     CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
                 End If
 
