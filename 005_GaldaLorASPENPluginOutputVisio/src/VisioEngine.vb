@@ -258,8 +258,8 @@ Public Module VisioEngine
         'Set our objects to nothing.
         vizApp = Nothing
 
-        'Start up the Windows Explorer
-        Process.Start("explorer.exe", DesiredPath)
+        'Start up the Windows Explorer (without the trailing backslash, which Mono's argument parsing takes for an unfinished escape)
+        Process.Start("explorer.exe", DesiredPath.TrimEnd("\"c))
     End Sub
 
     ''' <summary>
