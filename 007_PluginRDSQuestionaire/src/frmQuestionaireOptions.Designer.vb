@@ -317,6 +317,7 @@ Partial Class frmQuestionaireOptions
         Me.Button1.Size = New System.Drawing.Size(78, 39)
         Me.Button1.TabIndex = 8
         Me.Button1.Text = "Cancel"
+        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Button1.UseVisualStyleBackColor = True
         '
         'GroupBox_SANOptions
@@ -343,7 +344,8 @@ Partial Class frmQuestionaireOptions
         'frmQuestionaireOptions
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        ' Not scaled: the code places the options boxes at fixed points beside the designed controls.
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(755, 279)
         Me.Controls.Add(Me.GroupBox_SANOptions)
         Me.Controls.Add(Me.Button1)
