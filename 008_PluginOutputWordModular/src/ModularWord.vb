@@ -119,7 +119,8 @@ Public Module ModularWord
             destDoc.Save(outfile)
             ' The elapsed time is shown in seconds, for example 2500 ms shows as 2.5.
             MsgBox("The Word Document Output has completed." & vbLf & "Time: " & sw.ElapsedMilliseconds / 1000.0 & " seconds." & vbLf & "Output is in: " & outdir)
-            Process.Start("explorer.exe", outdir)
+            ' Quoted and without the closing backslash, so the folder reaches Explorer whole on every platform.
+            Process.Start("explorer.exe", """" & outdir.TrimEnd("\"c) & """")
         Catch ex As System.IO.IOException
             ' Any IOException raised inside the Try, including one from loading a module, produces
             ' this same message.

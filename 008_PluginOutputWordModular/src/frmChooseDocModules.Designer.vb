@@ -173,7 +173,7 @@ Partial Class frmChooseDocModules
         'PresetsBindingSource
         '
         Me.PresetsBindingSource.DataMember = "Presets"
-        Me.PresetsBindingSource.DataSource = Me.DocsDataSetBindingSource
+        Me.PresetsBindingSource.DataSource = Me.DocsDataSet
         '
         'DocsDataSetBindingSource
         '

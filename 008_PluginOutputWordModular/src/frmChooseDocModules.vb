@@ -88,9 +88,9 @@ Public Class frmChooseDocModules
         Dim DirList As String() = IO.Directory.GetDirectories(DocDirectory)
 
         For Each strFile As String In DocList
-            ' The file name is the text after the last backslash, and the node text is the part
-            ' before its first dot, so "Intro.v2.doc" shows as "Intro".
-            Dim strSplitFile1() As String = strFile.Split("\"c)
+            ' The file name is the text after the last backslash (or the system's separator), and the
+            ' node text is the part before its first dot, so "Intro.v2.doc" shows as "Intro".
+            Dim strSplitFile1() As String = strFile.Split("\"c, IO.Path.DirectorySeparatorChar)
             Dim strFileName1 As String = strSplitFile1(strSplitFile1.Length - 1)
             Dim SplitFile() As String = strFileName1.Split("."c)
             Dim ConvertedName() As String = SplitFile(0).Split("_"c)
@@ -319,11 +319,11 @@ Public Class frmChooseDocModules
             Dim tmpDocInfo As DocInfo = CType(tn.Tag, DocInfo)
             doclist.Add(tmpDocInfo.Doc)
         Next
-        ModularWord.OpenAndPopulateTemplate(ModularWord.DS, doclist)
+        ModularWord.OpenAndPopulateTemplate(ASPEN_Utils.ASPEN_Globals.FilerDS, doclist)
         ' The metric is logged after generation; a MissingMethodException from the logging library
         ' is shown as a message and not rethrown, so the document is still produced.
         Try
-            ASPEN_Utils.SDSMetricsLog.logSDSMetrics(ASPEN_Utils.SDSMetricsLog.SDSMetricsRecord.RecordType.Document)
+            ASPEN_Utils.SDSMetricsLog.logSDSMetrics(ASPEN_Utils.MetricCode.SDS_DocOutput)
         Catch ex As MissingMethodException
             MsgBox("Some of the functions in SDS have to be disabled since your GaldaLor Synergy is out of date. To fully utilize all of the SDS functions, you need upgrade your GaldaLor Synergy to 2.2.0.4 or above.")
         End Try

@@ -24,6 +24,7 @@ Public Class frmStorageDesignStudio
         addJob("Open Design...", AddressOf chooseDesign)
         addJob("Error Check", AddressOf runErrorCheck)
         addJob("CLI Scripts", AddressOf GaldaLor.ASPEN.Plugin_Output_CLI.CLI_Output_Engine.DoAllOutput)
+        addJob("Word Document", Sub() Call New Plugin_Output_Word_Modular.frmChooseDocModules().Show(Me))
         addJob("RDS Questionnaire", AddressOf Plugin_RDS_Questionaire.RDSQuestionaire.Run)
         addJob("Visio Drawing", Sub() GaldaLor.ASPEN.Plugin_Output_Visio.VisioEngine.RunVisioOutput(FilerDS))
         addJob("Email Project", AddressOf ASPEN_Util.EmailProject)
