@@ -1,5 +1,8 @@
 Imports System.IO
 
+' Mono's Windows Forms keeps one driver for the process: the tests that show windows run one at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Run as the entry assembly of its own AppDomain (see InEntryDomain), it reports there what the
 ' code finds when it runs as the program: the application directory and version, the plug-ins.
 Public Module EntryPoint
