@@ -194,13 +194,14 @@ Public Class EmailProjectScenario
 
             MakeDesign()
             ErrorCheckScenario.OpenDesign(form)
+            Dim strDesign As String = FilerDS.GetXml()
             answer = New ModalAnswer(DialogResult.Cancel, DialogResult.OK)
             ErrorCheckScenario.ClickJob(form, "Email Project")
             answer.Done()
             data.SetData("cancelled", String.Join("|", answer.Titles))
-            Dim sent As New FilerDataSet
-            sent.ReadXml(Path.Combine(strOut, "TempOutput", "Acme_Refresh.ads"))
-            data.SetData("sent", sent.GetXml() = FilerDS.GetXml() AndAlso sent.FlexVol.Count = 3)
+            ' The project sent opens in the window as the design it was.
+            form.openDesign(Path.Combine(strOut, "TempOutput", "Acme_Refresh.ads"))
+            data.SetData("sent", FilerDS.GetXml() = strDesign AndAlso FilerDS.FlexVol.Count = 3)
         Finally
             If Directory.Exists(strOut) Then Directory.Delete(strOut, True)
         End Try
