@@ -3,8 +3,9 @@
 ' (synergytool.example) pointed at 127.0.0.1 (.ci/run); the scenarios start it themselves.
 
 Public Module PublishJobs
-    ' A portfolio with the given solutions (name, customer) in a folder, as the default portfolio.
-    Public Function NewPortfolio(ByVal ParamArray nameCustomers As String()) As String
+    ' A portfolio with the given solutions (name, customer) in a folder, as the default portfolio;
+    ' more may be added to the folder first.
+    Public Function NewPortfolio(ByVal nameCustomers As String(), Optional ByVal more As Action(Of MyPortfolioFolder) = Nothing) As String
         Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".clv")
         Dim root As MyPortfolioRoot = MyPortfolioNodeFactory.Instance.createNewPortfolio()
         Dim folder As New MyPortfolioFolder(root, False) With {.Label = "Customers"}
@@ -13,6 +14,7 @@ Public Module PublishJobs
             solution.Label = nameCustomers(i)
             solution.CustomerName = nameCustomers(i + 1)
         Next
+        If more IsNot Nothing Then more(folder)
         Save_Zipped_XML(strFile, root.toXML(""))
         SynergySettings.Instance.setValue("MyPortfolio", "MyPortfolioDefault", strFile)
         Return strFile
@@ -81,7 +83,7 @@ End Module
 Public Class PublishScenario
     ' args(1): the service's folder.
     Public Shared Sub Run(ByVal args As String())
-        Dim strFile As String = NewPortfolio("Data Centre", "Acme")
+        Dim strFile As String = NewPortfolio({"Data Centre", "Acme"})
         Using service As New PublishService.PublishService(args(1))
             RunMainWindow({DialogResult.Yes, DialogResult.OK},
                 Sub(main)
@@ -99,43 +101,52 @@ End Class
 Public Class PublishOutcomesScenario
     ' args(1): the service's folder.
     Public Shared Sub Run(ByVal args As String())
-        Dim strFile As String = NewPortfolio("", "Acme", "Lab", "", "Branch Office", "Acme")
-        Dim service As New PublishService.PublishService(args(1))
-        RunMainWindow({DialogResult.Yes, DialogResult.OK},
-            Sub(main)
-                Dim projects As Form = OpenPortfolio(main, "Internal")
-                Dim outcomes As New List(Of String)
-                Dim state As Func(Of String, String) = Function(strLabel)
-                                                           Dim s As MyPortfolioSolution = CType(SelectNode(projects, strLabel), MyPortfolioSolution)
-                                                           Return s.Published & "," & s.PublishedBy
-                                                       End Function
-                ' The service refuses a solution with no name: the values it had come back.
-                CType(SelectNode(projects, ""), MyPortfolioSolution).PublishedBy = "earlier"
-                outcomes.Add(Publish(projects, "", DialogResult.Yes, DialogResult.OK) & "=" & state(""))
-                ' Unsaved changes: cancelling the save publishes nothing; saving goes on to publish.
-                SelectNode(projects, "Customers")
-                Dim add As New ModalAnswer(DialogResult.OK) With {.Fill = Sub(f) CType(Member(f, "tbProjectName"), TextBox).Text = "Prospects"}
-                CType(Member(projects, "mnuProjectsAddProjectFolder"), ToolStripMenuItem).PerformClick()
-                add.Done()
-                outcomes.Add(Publish(projects, "Lab", DialogResult.Yes, DialogResult.Cancel) & "=" & state("Lab"))
-                ' No customer: published, with the service's warning.
-                outcomes.Add(Publish(projects, "Lab", DialogResult.Yes, DialogResult.OK, DialogResult.OK) & "=" & state("Lab"))
-                outcomes.Add(Publish(projects, "Lab", DialogResult.OK))
-                ' The service does not answer.
-                service.Dispose()
-                outcomes.Add(Publish(projects, "Branch Office", DialogResult.Yes, DialogResult.OK) & "=" & state("Branch Office"))
-                Note("outcomes", outcomes.ToArray())
+        ' Twin holds two results of one plug-in, neither of them authoritative.
+        Dim strFile As String = NewPortfolio({"", "Acme", "Lab", "", "Branch Office", "Acme", "Twin", "Acme"},
+            Sub(folder)
+                For Each strModel As String In {"Model 1", "Model 2"}
+                    Dim data As New MyPortfolioDataRootNode(folder.Children.Last()) With {.Label = strModel}
+                    data.Specifications.PluginID = "sample.Alpha"
+                Next
             End Sub)
-        service.Dispose()
+        Using service As New PublishService.PublishService(args(1))
+            RunMainWindow({DialogResult.Yes, DialogResult.OK},
+                Sub(main)
+                    Dim projects As Form = OpenPortfolio(main, "Internal")
+                    Dim outcomes As New List(Of String)
+                    Dim state As Func(Of String, String) = Function(strLabel)
+                                                               Dim s As MyPortfolioSolution = CType(SelectNode(projects, strLabel), MyPortfolioSolution)
+                                                               Return s.Published & "," & s.PublishedBy
+                                                           End Function
+                    ' The service refuses a solution with no name: the values it had come back.
+                    CType(SelectNode(projects, ""), MyPortfolioSolution).PublishedBy = "earlier"
+                    outcomes.Add(Publish(projects, "", DialogResult.Yes, DialogResult.OK) & "=" & state(""))
+                    ' Unsaved changes: cancelling the save publishes nothing; saving goes on to publish.
+                    SelectNode(projects, "Customers")
+                    Dim add As New ModalAnswer(DialogResult.OK) With {.Fill = Sub(f) CType(Member(f, "tbProjectName"), TextBox).Text = "Prospects"}
+                    CType(Member(projects, "mnuProjectsAddProjectFolder"), ToolStripMenuItem).PerformClick()
+                    add.Done()
+                    outcomes.Add(Publish(projects, "Lab", DialogResult.Yes, DialogResult.Cancel) & "=" & state("Lab"))
+                    ' No customer: published, with the service's warning.
+                    outcomes.Add(Publish(projects, "Lab", DialogResult.Yes, DialogResult.OK, DialogResult.OK) & "=" & state("Lab"))
+                    ' Refused before anything is sent: published already; several results, none authoritative.
+                    outcomes.Add(Publish(projects, "Lab", DialogResult.OK))
+                    outcomes.Add(Publish(projects, "Twin", DialogResult.OK))
+                    ' The service does not answer.
+                    service.Dispose()
+                    outcomes.Add(Publish(projects, "Branch Office", DialogResult.Yes, DialogResult.OK) & "=" & state("Branch Office"))
+                    Note("outcomes", outcomes.ToArray())
+                End Sub)
+        End Using
         Note("saved", String.Join(",", {"", "Lab", "Branch Office"}.Select(Function(s) SavedSolution(strFile, s).Published)) & "," &
-             CType(MyPortfolioNodeFactory.Instance.createFromXmlDocument(strFile).Children(1).Children.Count, Integer))
+             MyPortfolioNodeFactory.Instance.createFromXmlDocument(strFile).Children(1).Children.Count)
         IO.File.Delete(strFile)
     End Sub
 End Class
 
 Public Class PublishContextScenario
     Public Shared Sub Run(ByVal args As String())
-        Dim strFile As String = NewPortfolio("Data Centre", "Acme")
+        Dim strFile As String = NewPortfolio({"Data Centre", "Acme"})
         RunMainWindow({DialogResult.Yes, DialogResult.OK},
             Sub(main)
                 Dim projects As Form = OpenPortfolio(main, "Unknown")
@@ -210,9 +221,10 @@ Public Class PublishTests
                           Assert.EndsWith("|Save My Portfolio: My Portfolio has unsaved changes. It must be saved before the solution is published. Save it now?|" &
                                           "Published with Warnings: The solution was published with warnings: The solution names no customer.=True," & Environment.UserName, outcomes(2))
                           Assert.Equal("Already Published: This solution has already been published and cannot be published again.", outcomes(3))
-                          Assert.EndsWith("|Publish Failed: The solution could not be published: the publishing service could not be reached. Check your network connection and try again.=False,", outcomes(4))
+                          Assert.Equal("Several Results: The solution holds several Alpha results and none of them is authoritative. Set one of them as authoritative before publishing.", outcomes(4))
+                          Assert.EndsWith("|Publish Failed: The solution could not be published: the publishing service could not be reached. Check your network connection and try again.=False,", outcomes(5))
                           ' Saved: the new folder, and only the solution the service took as published.
-                          Assert.Equal("False,True,False,4", domain.GetData("saved"))
+                          Assert.Equal("False,True,False,5", domain.GetData("saved"))
                           Assert.Single(received())
                       End Sub, "PublishOutcomesScenario", strFolder)
     End Sub
