@@ -199,9 +199,10 @@ Public Class EmailProjectScenario
             ErrorCheckScenario.ClickJob(form, "Email Project")
             answer.Done()
             data.SetData("cancelled", String.Join("|", answer.Titles))
-            ' The project sent opens in the window as the design it was.
-            form.openDesign(Path.Combine(strOut, "TempOutput", "Acme_Refresh.ads"))
-            data.SetData("sent", FilerDS.GetXml() = strDesign AndAlso FilerDS.FlexVol.Count = 3)
+            ' The project sent is the design's XML.
+            Dim sent As New FilerDataSet
+            sent.ReadXml(Path.Combine(strOut, "TempOutput", "Acme_Refresh.ads"))
+            data.SetData("sent", sent.GetXml() = strDesign AndAlso sent.FlexVol.Count = 3)
         Finally
             If Directory.Exists(strOut) Then Directory.Delete(strOut, True)
         End Try

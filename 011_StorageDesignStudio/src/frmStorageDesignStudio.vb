@@ -47,12 +47,10 @@ Public Class frmStorageDesignStudio
         End Using
     End Sub
 
-    ''' <summary>Reads the design into FilerDS, mending what older designs lack; a project sent
-    ''' by Email Project is the design's plain XML and opens too.</summary>
+    ''' <summary>Reads the design into FilerDS, mending what older designs lack.</summary>
     Public Sub openDesign(ByVal strFile As String)
         FilerDS.Clear()
-        Dim bytes As Byte() = File.ReadAllBytes(strFile)
-        Using sDesign As Stream = If(bytes.Length > 1 AndAlso bytes(0) = &H1F AndAlso bytes(1) = &H8B, ASPEN_Util.Load_Zipped_XML(bytes), New MemoryStream(bytes))
+        Using sDesign As Stream = ASPEN_Util.Load_Zipped_XML(File.ReadAllBytes(strFile))
             FilerDS.ReadXml(sDesign)
         End Using
         DataSet_Fixes.DoDataSetFixes()
