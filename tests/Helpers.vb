@@ -62,6 +62,8 @@ Public Class ModalAnswer
         For Each f As Form In Application.OpenForms
             If f.Modal AndAlso f IsNot lastDialog AndAlso f.Visible Then
                 Dim button As Button = findButton(f, answers.Peek())
+                ' Mono's file dialogs answer OK with their accept button (Open or Save), which carries no DialogResult.
+                If button Is Nothing AndAlso answers.Peek() = DialogResult.OK Then button = TryCast(f.AcceptButton, Button)
                 If button IsNot Nothing Then
                     answers.Dequeue()
                     If answers.Count = 0 Then tmr.Stop()
@@ -83,8 +85,10 @@ Public Class ModalAnswer
 
     Private Function findButton(ByVal parent As Control, ByVal answer As DialogResult) As Button
         For Each c As Control In parent.Controls
-            ' Mono's message box buttons carry their answer in their text alone.
-            If TypeOf c Is Button AndAlso (CType(c, Button).DialogResult = answer OrElse c.Text.Replace("&", "") = answer.ToString()) Then Return CType(c, Button)
+            ' Mono's message box buttons carry their answer in their text alone (in a Yes/No/Cancel
+            ' box its No button even has Cancel's DialogResult).
+            Dim strText As String = c.Text.Replace("&", "")
+            If TypeOf c Is Button AndAlso If([Enum].IsDefined(GetType(DialogResult), strText), strText = answer.ToString(), CType(c, Button).DialogResult = answer) Then Return CType(c, Button)
             Dim inner As Button = findButton(c, answer)
             If inner IsNot Nothing Then Return inner
         Next

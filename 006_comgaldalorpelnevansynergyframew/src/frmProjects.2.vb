@@ -167,9 +167,10 @@ Partial Public Class frmProjects
             End If
             MessageBox.Show(DialogMessage, DialogTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ' Save is disabled before Close so that FormClosed does not offer to save an empty
-            ' portfolio.
+            ' portfolio. Mono raises Shown inside the dock panel's Show: the form closes once
+            ' that Show is done.
             btnSave.Enabled = False
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End If
     End Sub
 

@@ -1,6 +1,15 @@
 Imports System.Drawing
 Imports com.galdalor.pelnevan.synergy.pluginAPI
 
+' The sample plug-ins' window: a plain plug-in form with the My Portfolio data it opens with.
+Public Class SampleForm
+    Inherits SynergyForm
+
+    Public Sub New(ByVal plugin As SynergyPlugin, ByVal cloneFrom As MyPortfolioDataRootNode)
+        MyBase.New(plugin, cloneFrom)
+    End Sub
+End Class
+
 Public MustInherit Class SamplePlugin
     Inherits SynergyPlugin
 
@@ -17,7 +26,7 @@ Public MustInherit Class SamplePlugin
     End Function
 
     Public Overrides Function getFormType() As Type
-        Return GetType(SynergyForm)
+        Return GetType(SampleForm)
     End Function
 
     Public Overrides Function getPluginId() As String
