@@ -175,8 +175,9 @@ Partial Public Class frmProjects
 
     Private Sub bbPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
 
-        ' The whole tvProjects tree is copied into the print form's TreeView1 and fully expanded
-        ' before that form is shown modally.
+        ' The whole tvProjects tree is copied into the print form's TreeView1 (emptied of the last
+        ' print's copy) and fully expanded before that form is shown modally.
+        n.TreeView1.Nodes.Clear()
         IterateTreeNodesToPrint(Me.tvProjects.Nodes, Nothing)
 
         n.TreeView1.ExpandAll()

@@ -209,16 +209,16 @@ Partial Public Class frmProjects
 			bResult = False
 
 			' On a copy the source data is cloned and given new IDs, with the old solution IDs
-			' recorded and publish values cleared. Its parent is then set to the target. On a cut
-			' the detached data node and its existing tree node are used as they are.
+			' recorded and publish values cleared. On a cut the detached data node and its existing
+			' tree node are used as they are. Either way its parent is then set to the target.
 			If m_CutCopyNode = 2 Then
 				' copy
 				mpSource = MyPortfolioNodeFactory.Instance.cloneNode(mpSource)
 				generateNewNodeIds(mpSource, True, True, True)
-				mpSource.Parent = mpTarget
 
 				bResult = True
 			End If
+			mpSource.Parent = mpTarget
 
 			' The tree only changes when resolveAuthoritativeDataConflicts returns True for the
 			' target and source. Otherwise the paste ends with nothing added to the tree.
