@@ -217,12 +217,16 @@ Public Class TreeEditScenario
                     titles.Add(PortfolioTree.Answer(Sub() t.Raise("tvProjects_DoubleClick", EventArgs.Empty), Sub(f) CType(Member(f, pair(1)), TextBox).Text = pair(2)))
                 Next
                 Dim strLong As String = New String("x"c, 60)
-                titles.Add(t.Click("Call back", "mnuNotesEditNote", Sub(f) CType(Member(f, "rtbNote"), RichTextBox).Text = strLong))
+                Dim strOpened As String = Nothing
+                titles.Add(t.Click("Call back", "mnuNotesEditNote", Sub(f)
+                                                                        strOpened = CType(Member(f, "rtbNote"), RichTextBox).Text
+                                                                        CType(Member(f, "rtbNote"), RichTextBox).Text = strLong
+                                                                    End Sub))
                 titles.Add(t.Click("Review", "mnuAppointmentsEditAppointment", Sub(f)
                                                                                    CType(Member(f, "dtpAppointmentDate"), DateTimePicker).Value = #2/1/2027#
                                                                                    CType(Member(f, "cbRemindMe"), CheckBox).Checked = True
                                                                                End Sub))
-                d.SetData("edited", String.Join(",", titles))
+                d.SetData("edited", String.Join(",", titles) & ":" & strOpened)
 
                 ' Deletes: No keeps the node; the Modeling system folder asks nothing and stays.
                 titles.Clear()
@@ -232,6 +236,8 @@ Public Class TreeEditScenario
                 titles.Add(t.Click(strLong.Substring(0, 50) & "...", "mnuNotesDeleteNote", Nothing, DialogResult.Yes))
                 titles.Add(t.Click("Review", "mnuAppointmentsDeleteAppointment", Nothing, DialogResult.Yes))
                 titles.Add(t.Click("Site", "mnuProjectsDelete", Nothing, DialogResult.Yes))
+                t.Click("Clients", "mnuProjectsAddSolution", Sub(f) CType(Member(f, "tbSolutionName"), TextBox).Text = "Lost deal")
+                titles.Add(t.Click("Lost deal", "mnuDeleteSolution", Nothing, DialogResult.Yes))
                 titles.Add(t.Click("Modeling", "mnuProjectsDelete", Nothing, DialogResult.Yes))
                 d.SetData("deleted", String.Join(",", titles))
             End Sub)
@@ -418,8 +424,14 @@ Public Class TreeAuthoritativeScenario
                 ' With no other authoritative result, setting the flag asks nothing.
                 Dim setA As ToolStripItem = t.RightClick("Sizing A").Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Set 'Authoritative' flag")
                 steps.Add(PortfolioTree.Answer(Sub() setA.PerformClick(), Nothing) & ":" & state())
+                ' The plug-in data's own menu deletes it.
+                Dim delete As ToolStripItem = t.RightClick("Sizing B").Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Delete")
+                steps.Add(PortfolioTree.Answer(Sub() delete.PerformClick(), Nothing, DialogResult.Yes) & ":" & (t.Node("Sizing B") Is Nothing))
                 d.SetData("steps", steps.ToArray())
             End Sub)
+        Dim results As New ArrayList
+        MyPortfolioUtil.findAuthoritativeDataRootNodes(saved, results)
+        d.SetData("saved", String.Join(",", results.Cast(Of MyPortfolioNode)().Select(Function(n) n.Label)))
     End Sub
 End Class
 
@@ -430,9 +442,9 @@ Public Class PortfolioTreeTests
         InEntryDomain(Sub(domain)
                           Assert.Equal("Add Project Folder,Add Solution,Hardware,Software,Services,Add Note,Appointment,Add Project Folder,Hardware", domain.GetData("added"))
                           Assert.Equal("As Sold", domain.GetData("state"))
-                          Assert.Equal("Rename Project Folder,Edit Solution,Hardware,Software,Services,Edit Note,Appointment", domain.GetData("edited"))
+                          Assert.Equal("Rename Project Folder,Edit Solution,Hardware,Software,Services,Edit Note,Appointment:Call back", domain.GetData("edited"))
                           Assert.Equal("33:DarkGreen:True", domain.GetData("built"))
-                          Assert.Equal("Delete Services?,Delete Services?,Delete Software?,Delete Note?,Delete Appointment?,Delete Project Folder?,", domain.GetData("deleted"))
+                          Assert.Equal("Delete Services?,Delete Services?,Delete Software?,Delete Note?,Delete Appointment?,Delete Project Folder?,Delete Solution?,", domain.GetData("deleted"))
                           Assert.Equal("My Portfolio(Root)" & vbLf & " Modeling(Folder)" & vbLf & " Clients(Folder)" & vbLf & "  Acme SAN(Solution)" & vbLf &
                                        "   FAS3170(Hardware)" & vbLf, domain.GetData("saved"))
                           Assert.Equal("Acme Corp,As Built", domain.GetData("acme"))
@@ -513,8 +525,9 @@ Public Class PortfolioTreeTests
     <Fact>
     Public Sub SetsAndClearsTheAuthoritativeResult()
         InEntryDomain(Sub(domain)
-                          Assert.Equal({"Select Authoritative Data:True/10,False/", "Select Authoritative Data:False/,True/10", ":False/,False/", ":True/10,False/"},
+                          Assert.Equal({"Select Authoritative Data:True/10,False/", "Select Authoritative Data:False/,True/10", ":False/,False/", ":True/10,False/", "Confirm Delete:True"},
                                        CType(domain.GetData("steps"), String()))
+                          Assert.Equal("Sizing A", domain.GetData("saved"))
                       End Sub, "TreeAuthoritativeScenario")
     End Sub
 

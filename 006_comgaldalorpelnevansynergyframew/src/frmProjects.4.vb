@@ -313,11 +313,12 @@ Partial Public Class frmProjects
 		frmNote.ShowDialog()
 
 		' An empty note adds nothing. Here the label holds the full text, because only doEditNote
-		' shortens labels and sets TextData.
+		' shortens labels; TextData holds the text that doEditNote opens.
 		If Len(frmNote.rtbNote.Text) > 0 Then
 			Dim tnChild As Syncfusion.Windows.Forms.Tools.TreeNodeAdv
 			Dim mpNote As New MyPortfolioNote(CType(tvProjects.SelectedNode.Tag, MyPortfolioNode))
 			mpNote.Label = frmNote.rtbNote.Text
+			mpNote.TextData = frmNote.rtbNote.Text
 			tnChild = MyPortfolioNodeFactory.Instance.createTreeNodeAdv(mpNote, tvProjects.SelectedNode, bDisplayAllNodes, False)
 
 			tnChild.BringIntoView()
