@@ -143,21 +143,22 @@ Public Class PortfolioTree
         Projects.GetType().GetMethod(strHandler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(Projects, New Object() {Tree, e})
     End Sub
 
-    ' Right-clicks the node; gives the context menu that opens (closed again), or Nothing.
+    ' Right-clicks the node (the button's release, then the context menu request it makes); gives
+    ' the one context menu that opens (closed again), or Nothing when none or more open.
     Public Function RightClick(ByVal strNode As String) As ContextMenuStrip
-        Dim tn As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = Node(strNode)
-        Dim pt As Drawing.Point = Tree.PointToClient(ScreenPoint(tn))
-        Raise("tvProjects_MouseDown", New MouseEventArgs(MouseButtons.Right, 1, pt.X, pt.Y, 0))
-        Raise("tvProjects_MouseUp", New MouseEventArgs(MouseButtons.Right, 1, pt.X, pt.Y, 0))
+        Dim pt As Drawing.Point = ScreenPoint(Node(strNode))
+        Dim ptClient As Drawing.Point = Tree.PointToClient(pt)
+        Raise("tvProjects_MouseDown", New MouseEventArgs(MouseButtons.Right, 1, ptClient.X, ptClient.Y, 0))
+        Raise("tvProjects_MouseUp", New MouseEventArgs(MouseButtons.Right, 1, ptClient.X, ptClient.Y, 0))
+        Dim m As Message = Message.Create(Tree.Handle, &H7B, Tree.Handle, New IntPtr((pt.Y << 16) Or pt.X))
+        Dim args As Object() = {m}
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tree, args)
         Dim strips As IEnumerable = CType(GetType(ToolStripManager).GetField("toolstrips", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), IEnumerable)
-        For Each w As WeakReference In strips.Cast(Of WeakReference)().ToArray()
-            Dim cms As ContextMenuStrip = TryCast(w.Target, ContextMenuStrip)
-            If cms IsNot Nothing AndAlso cms.Visible Then
-                cms.Close()
-                Return cms
-            End If
+        Dim shown As ContextMenuStrip() = strips.Cast(Of WeakReference)().Select(Function(w) TryCast(w.Target, ContextMenuStrip)).Where(Function(c) c IsNot Nothing AndAlso c.Visible).ToArray()
+        For Each cms As ContextMenuStrip In shown
+            cms.Close()
         Next
-        Return Nothing
+        Return If(shown.Length = 1, shown(0), Nothing)
     End Function
 
     ' The menu's name and its items that show, a disabled one marked with "-".

@@ -181,6 +181,16 @@ Namespace Syncfusion.Windows.Forms.Tools
             MyBase.OnItemDrag(New ItemDragEventArgs(e.Button, New TreeNodeAdv() {node}))
         End Sub
 
+        ''' <summary>
+        ''' A right-click shows the tree's own context menu only: without one, the request does not
+        ''' go on to the parent, whose menu would open over the menus the tree's owner shows itself.
+        ''' </summary>
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            Const WM_CONTEXTMENU As Integer = &H7B
+            If m.Msg = WM_CONTEXTMENU AndAlso ContextMenuStrip Is Nothing AndAlso ContextMenu Is Nothing Then Return
+            MyBase.WndProc(m)
+        End Sub
+
         Protected Overrides Sub OnAfterCheck(ByVal e As TreeViewEventArgs)
             MyBase.OnAfterCheck(e)
             InvalidateNode(e.Node)
