@@ -264,6 +264,8 @@ Public Class TreeClipboardScenario
                 ' The menu opened on Beta offers Paste for the cut hardware.
                 d.SetData("menus", d.GetData("menus") & " / " & t.Items(t.RightClick("Beta")))
                 t.Click("Beta", "mnuPasteSolution", Nothing)
+                ' The cut is pasted once.
+                d.SetData("menus", d.GetData("menus") & " / " & t.Items(t.RightClick("Acme")))
                 d.SetData("pasted", String.Join(",", t.Node("Beta").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text)))
             End Sub)
         d.SetData("saved", PortfolioTree.Outline(saved))
@@ -415,7 +417,13 @@ Public Class TreeAuthoritativeScenario
         Dim saved As MyPortfolioRoot = PortfolioTree.Run(PortfolioTree.Sample(),
             Sub(t)
                 Dim steps As New List(Of String)
-                Dim state As Func(Of String) = Function() String.Join(",", {"Sizing A", "Sizing B"}.Select(Function(s) CType(t.Node(s).Tag, MyPortfolioDataRootNode).Authoritative & "/" & String.Join("", t.Node(s).LeftImageIndices)))
+                ' Each result's flag and pin, then whether the portfolio is to be saved (it is saved then).
+                Dim state As Func(Of String) = Function()
+                                                   Dim s As String = String.Join(",", {"Sizing A", "Sizing B"}.Select(Function(n) CType(t.Node(n).Tag, MyPortfolioDataRootNode).Authoritative & "/" & String.Join("", t.Node(n).LeftImageIndices)))
+                                                   s &= ":" & CType(Member(t.Projects, "btnSave"), ICreate.Controls.Bars.ButtonBarButton).Enabled
+                                                   Handle(t.Projects, "bbSave_Click")
+                                                   Return s
+                                               End Function
                 For Each answer As DialogResult In {DialogResult.Cancel, DialogResult.OK}
                     Dim item As ToolStripItem = t.RightClick("Sizing B").Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Set 'Authoritative' flag")
                     steps.Add(PortfolioTree.Answer(Sub() item.PerformClick(), Nothing, answer) & ":" & state())
@@ -459,6 +467,7 @@ Public Class PortfolioTreeTests
                           Assert.StartsWith("mnuSolutions:Edit Solution|Add Project Folder|Add Hardware|Add Software|Add Services|Add Note|Add Appointment|Cut|Copy|-Paste|Delete|", menus(0))
                           Assert.StartsWith("mnuProjects:Rename Project Folder|Add Project Folder|Add Solution|Add Note|Add Appointment|Cut|Copy|Paste|Delete|", menus(1))
                           Assert.StartsWith("mnuSolutions:Edit Solution|Add Project Folder|Add Hardware|Add Software|Add Services|Add Note|Add Appointment|Cut|Copy|Paste|Delete|", menus(2))
+                          Assert.Contains("|Copy|-Paste|", menus(3))
                           Assert.Equal("ONTAP,Install srv,Call back,Kick-off,Sizing A,Sizing B", domain.GetData("cut"))
                           Assert.Equal("FAS filer", domain.GetData("pasted"))
                           Dim ids As String() = CType(domain.GetData("ids"), String())
@@ -526,7 +535,7 @@ Public Class PortfolioTreeTests
     <Fact>
     Public Sub SetsAndClearsTheAuthoritativeResult()
         InEntryDomain(Sub(domain)
-                          Assert.Equal({"Select Authoritative Data:True/10,False/", "Select Authoritative Data:False/,True/10", ":False/,False/", ":True/10,False/", "Confirm Delete:True"},
+                          Assert.Equal({"Select Authoritative Data:True/10,False/:False", "Select Authoritative Data:False/,True/10:True", ":False/,False/:True", ":True/10,False/:True", "Confirm Delete:True"},
                                        CType(domain.GetData("steps"), String()))
                           Assert.Equal("Sizing A", domain.GetData("saved"))
                       End Sub, "TreeAuthoritativeScenario")

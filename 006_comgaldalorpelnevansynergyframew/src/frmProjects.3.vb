@@ -565,6 +565,7 @@ Partial Public Class frmProjects
             MPDRN.Authoritative = False
 
             recreateTreeNode(Me.tvProjects.SelectedNode, MPDRN)
+            btnSave.Enabled = True
 
         End If
 
@@ -589,6 +590,7 @@ Partial Public Class frmProjects
             End If
 
             recreateTreeNode(Me.tvProjects.SelectedNode, MPDRN)
+            btnSave.Enabled = True
 
         End If
 

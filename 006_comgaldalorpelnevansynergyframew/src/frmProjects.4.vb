@@ -195,7 +195,7 @@ Partial Public Class frmProjects
 
 	Private Sub handleContextMenuPasteNode(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPasteServices.Click, mnuPasteSoftware.Click, mnuPasteHardware.Click, mnuPasteSolution.Click, mnuProjectsPaste.Click
 
-		' Paste does nothing until a cut or copy has stored a node. The stored node is never
+		' Paste does nothing until a cut or copy has stored a node. A copy's stored node is never
 		' cleared here, so pasting a copy again produces another clone each time.
 		If Not m_OldSelectNode Is Nothing Then
 			Dim bResult As Boolean
@@ -264,6 +264,8 @@ Partial Public Class frmProjects
 
 				tvProjects.EndUpdate()
 				btnSave.Enabled = True
+				' A cut node is pasted once: it is now in the tree, and cannot go in a second place.
+				If m_CutCopyNode = 1 Then m_OldSelectNode = Nothing
 			End If
 		End If
 	End Sub
