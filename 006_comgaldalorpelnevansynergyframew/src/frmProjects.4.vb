@@ -195,7 +195,7 @@ Partial Public Class frmProjects
 
 	Private Sub handleContextMenuPasteNode(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPasteServices.Click, mnuPasteSoftware.Click, mnuPasteHardware.Click, mnuPasteSolution.Click, mnuProjectsPaste.Click
 
-		' Paste does nothing until a cut or copy has stored a node. The stored node is never
+		' Paste does nothing until a cut or copy has stored a node. A copy's stored node is never
 		' cleared here, so pasting a copy again produces another clone each time.
 		If Not m_OldSelectNode Is Nothing Then
 			Dim bResult As Boolean
@@ -209,16 +209,16 @@ Partial Public Class frmProjects
 			bResult = False
 
 			' On a copy the source data is cloned and given new IDs, with the old solution IDs
-			' recorded and publish values cleared. Its parent is then set to the target. On a cut
-			' the detached data node and its existing tree node are used as they are.
+			' recorded and publish values cleared. On a cut the detached data node and its existing
+			' tree node are used as they are. Either way its parent is then set to the target.
 			If m_CutCopyNode = 2 Then
 				' copy
 				mpSource = MyPortfolioNodeFactory.Instance.cloneNode(mpSource)
 				generateNewNodeIds(mpSource, True, True, True)
-				mpSource.Parent = mpTarget
 
 				bResult = True
 			End If
+			mpSource.Parent = mpTarget
 
 			' The tree only changes when resolveAuthoritativeDataConflicts returns True for the
 			' target and source. Otherwise the paste ends with nothing added to the tree.
@@ -264,6 +264,8 @@ Partial Public Class frmProjects
 
 				tvProjects.EndUpdate()
 				btnSave.Enabled = True
+				' A cut node is pasted once: it is now in the tree, and cannot go in a second place.
+				If m_CutCopyNode = 1 Then m_OldSelectNode = Nothing
 			End If
 		End If
 	End Sub
@@ -313,11 +315,12 @@ Partial Public Class frmProjects
 		frmNote.ShowDialog()
 
 		' An empty note adds nothing. Here the label holds the full text, because only doEditNote
-		' shortens labels and sets TextData.
+		' shortens labels; TextData holds the text that doEditNote opens.
 		If Len(frmNote.rtbNote.Text) > 0 Then
 			Dim tnChild As Syncfusion.Windows.Forms.Tools.TreeNodeAdv
 			Dim mpNote As New MyPortfolioNote(CType(tvProjects.SelectedNode.Tag, MyPortfolioNode))
 			mpNote.Label = frmNote.rtbNote.Text
+			mpNote.TextData = frmNote.rtbNote.Text
 			tnChild = MyPortfolioNodeFactory.Instance.createTreeNodeAdv(mpNote, tvProjects.SelectedNode, bDisplayAllNodes, False)
 
 			tnChild.BringIntoView()
