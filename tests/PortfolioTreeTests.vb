@@ -4,6 +4,7 @@
 ' A plug-in whose results show in My Portfolio with a details control of its own.
 Public Class DetailsPlugin
     Inherits SynergyPlugin
+    Implements ISynergyPlugin
     Public Const ID As String = "tests.Details"
     Public Shared ReadOnly Details As New Label
 
@@ -25,7 +26,7 @@ Public Class DetailsPlugin
     Public Overrides Function getFormType() As Type
         Return GetType(SynergyForm)
     End Function
-    Public Overrides Function getMyPortfolioDetailsHandler(ByVal mpNode As MyPortfolioNode) As IMyPortfolioDetailsHandler
+    Public Shadows Function getMyPortfolioDetailsHandler(ByVal mpNode As MyPortfolioNode) As IMyPortfolioDetailsHandler Implements ISynergyPlugin.getMyPortfolioDetailsHandler
         Return New DetailsHandler
     End Function
 End Class

@@ -316,7 +316,7 @@ Public MustInherit Class SynergyPlugin
         myOwner.logPluginMetricData(Me, nCustomMetricCode, strData)
     End Sub
 
-    Public Overridable Function getMyPortfolioDetailsHandler(ByVal mpNode As MyPortfolioNode) As IMyPortfolioDetailsHandler Implements ISynergyPlugin.getMyPortfolioDetailsHandler
+    Public Function getMyPortfolioDetailsHandler(ByVal mpNode As MyPortfolioNode) As IMyPortfolioDetailsHandler Implements ISynergyPlugin.getMyPortfolioDetailsHandler
 
         Return Nothing
 
