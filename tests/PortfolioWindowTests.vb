@@ -30,6 +30,24 @@ Public Class PortfolioScenario
     End Sub
 End Class
 
+' At first start no default is set: My Portfolio opens the portfolio shipped beside the program.
+Public Class FirstStartPortfolioScenario
+    Public Shared Sub Run(ByVal args As String())
+        Dim data As AppDomain = AppDomain.CurrentDomain
+        SynergySettings.Instance.setValue("MyPortfolio", "MyPortfolioDefault", "")
+        RunMainWindow({DialogResult.Yes, DialogResult.OK},
+            Sub(main)
+                ' Without it the window says it cannot load the portfolio.
+                Dim answer As New ModalAnswer(DialogResult.OK)
+                CType(Member(main, "MyPortfolioToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                answer.Done()
+                Dim tv As TreeViewAdv = CType(Member(DefaultForm("frmProjects"), "tvProjects"), TreeViewAdv)
+                data.SetData("loaded", If(answer.Titles.Count > 0, answer.Titles(0), tv.Nodes(0).Text & ":" & tv.Nodes(0).Nodes(0).Text))
+            End Sub)
+        data.SetData("default", SynergySettings.Instance.getValue("MyPortfolio", "MyPortfolioDefault", Nothing))
+    End Sub
+End Class
+
 Public Class PortfolioWindowTests
 
     <Fact>
@@ -39,6 +57,14 @@ Public Class PortfolioWindowTests
                           Assert.True(CBool(domain.GetData("unsaved")))
                           Assert.Equal("Modeling,Customers,Prospects", domain.GetData("saved"))
                       End Sub, "PortfolioScenario")
+    End Sub
+
+    <Fact>
+    Public Sub OpensTheShippedPortfolioAtFirstStart()
+        InEntryDomain(Sub(domain)
+                          Assert.Equal("My Portfolio:Modeling", domain.GetData("loaded"))
+                          Assert.EndsWith("\My Portfolio\MyPortfolio.clv", CStr(domain.GetData("default")))
+                      End Sub, "FirstStartPortfolioScenario")
     End Sub
 
 End Class
