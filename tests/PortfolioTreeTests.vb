@@ -3,7 +3,7 @@
 
 ' A plug-in whose results show in My Portfolio with a details control of its own.
 Public Class DetailsPlugin
-    Inherits SynergyPlugin
+    Inherits TestPlugin
     Implements ISynergyPlugin
     Public Const ID As String = "tests.Details"
     Public Shared ReadOnly Details As New Label
@@ -13,18 +13,6 @@ Public Class DetailsPlugin
     End Function
     Public Overrides Function getPluginName() As String
         Return "Details"
-    End Function
-    Public Overrides Function getCommandLinkCategory() As SynergyPluginCategory
-        Return SynergyPluginCategory.TOOLS
-    End Function
-    Public Overrides Function getCommandLinkBitmap() As Drawing.Bitmap
-        Return Nothing
-    End Function
-    Public Overrides Function getMenuItemBitmap() As Drawing.Bitmap
-        Return Nothing
-    End Function
-    Public Overrides Function getFormType() As Type
-        Return GetType(SynergyForm)
     End Function
     Public Shadows Function getMyPortfolioDetailsHandler(ByVal mpNode As MyPortfolioNode) As IMyPortfolioDetailsHandler Implements ISynergyPlugin.getMyPortfolioDetailsHandler
         Return New DetailsHandler
