@@ -17,6 +17,40 @@ Public Class LicenceCheckScenario
     End Sub
 End Class
 
+Public Class ProgramStartScenario
+    ' Starts the program as Synergy.exe does, answering the start-up dialogs args(1) as a person
+    ' would, each after 3 seconds; with args(2) "first", .clv is not associated yet. Once the main
+    ' window is up and the splash has closed, the window is closed. A run still going 30 seconds
+    ' after the start is ended here.
+    Public Shared Sub Run(ByVal args As String())
+        If args.Length > 2 Then Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\.clv", False) Else RegistryUtil.setFileAssociations()
+        Dim answers As DialogResult() = Array.ConvertAll(args(1).Split(","c), Function(a) CType([Enum].Parse(GetType(DialogResult), a), DialogResult))
+        Dim answer As New ModalAnswer(answers) With {.Hold = 3000}
+        Dim data As AppDomain = AppDomain.CurrentDomain
+        Dim started As DateTime = DateTime.Now
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub(sender, e)
+                                 If (DateTime.Now - started).TotalSeconds > 30 Then
+                                     data.SetData("hung", True)
+                                     ' Mono asks a closed main window to quit, and it never does.
+                                     CType(ProgramObject("Application"), ApplicationServices.WindowsFormsApplicationBase).ApplicationContext.MainForm = Nothing
+                                     Application.ExitThread()
+                                     Return
+                                 End If
+                                 If answer.Titles.Count < answers.Length OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Modal OrElse TypeOf f Is frmSplashScreen) Then Return
+                                 Dim main As Form = Application.OpenForms.OfType(Of frmMainSynergy)().FirstOrDefault()
+                                 If main Is Nothing Then Return
+                                 data.SetData("splashClosed", True)
+                                 main.Close()
+                             End Sub
+        tmr.Start()
+        SynergyAssembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}})
+        tmr.Dispose()
+        data.SetData("dialogs", String.Join("|", answer.Titles))
+        data.SetData("associated", RegistryUtil.checkFileAssociations())
+    End Sub
+End Class
+
 Public Class MainWindowScenario
     Public Shared Sub Run(ByVal args As String())
         Dim data As AppDomain = AppDomain.CurrentDomain
@@ -68,11 +102,21 @@ End Class
 Public Class FrameworkTests
 
     <Fact>
-    Public Sub WithoutAKeyNoClosesTheProgram()
+    Public Sub WithoutAKeyNoEndsTheProgramOnAFirstStart()
         InEntryDomain(Sub(domain)
-                          Assert.True(CBool(domain.GetData("closed")))
+                          Assert.Null(domain.GetData("hung"))
                           Assert.Equal("Synergy License", domain.GetData("dialogs"))
-                      End Sub, "LicenceCheckScenario", "No")
+                          Assert.False(CBool(domain.GetData("associated")))
+                      End Sub, "ProgramStartScenario", "No", "first")
+    End Sub
+
+    <Fact>
+    Public Sub TheSplashClosesOnceTheMainWindowIsUp()
+        InEntryDomain(Sub(domain)
+                          Assert.True(CBool(domain.GetData("splashClosed")))
+                          Assert.Null(domain.GetData("hung"))
+                          Assert.Equal("Synergy License|Options", domain.GetData("dialogs"))
+                      End Sub, "ProgramStartScenario", "Yes,OK")
     End Sub
 
     <Fact>

@@ -48,6 +48,10 @@ Public Class ModalAnswer
     Private WithEvents tmr As New Timer With {.Interval = 50}
     Private ReadOnly answers As Queue(Of DialogResult)
     Private lastDialog As Form = Nothing
+    ' How long (milliseconds) each dialog stays open before it is answered, as a person reading it.
+    Public Hold As Integer = 0
+    Private heldDialog As Form = Nothing
+    Private heldSince As DateTime
     Public Title As String = Nothing
     Public ReadOnly Titles As New List(Of String)
     ' Fills in the dialog's fields before it is answered.
@@ -61,6 +65,8 @@ Public Class ModalAnswer
     Private Sub tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr.Tick
         For Each f As Form In Application.OpenForms
             If f.Modal AndAlso f IsNot lastDialog AndAlso f.Visible Then
+                If f IsNot heldDialog Then heldDialog = f : heldSince = DateTime.Now
+                If (DateTime.Now - heldSince).TotalMilliseconds < Hold Then Return
                 Dim button As Button = findButton(f, answers.Peek())
                 ' Mono's file dialogs answer OK with their accept button (Open or Save), which carries no DialogResult.
                 If button Is Nothing AndAlso answers.Peek() = DialogResult.OK Then button = TryCast(f.AcceptButton, Button)
@@ -109,9 +115,14 @@ Public Module Program
         Return DefaultForm("frmMainSynergy")
     End Function
 
+    ' The program's My.Application, My.Forms, ...
+    Public Function ProgramObject(ByVal strName As String) As Object
+        Return SynergyAssembly.GetType("com.galdalor.pelnevan.synergy.framework.My.MyProject").GetProperty(strName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+    End Function
+
     ' The program's default instance of a form (My.Forms).
     Public Function DefaultForm(ByVal strName As String) As Form
-        Dim forms As Object = SynergyAssembly.GetType("com.galdalor.pelnevan.synergy.framework.My.MyProject").GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim forms As Object = ProgramObject("Forms")
         Return CType(forms.GetType().GetProperty(strName).GetValue(forms), Form)
     End Function
 

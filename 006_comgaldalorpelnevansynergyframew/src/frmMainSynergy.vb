@@ -856,6 +856,8 @@ Public Class frmMainSynergy
                         Me.Close()
                     End If
                     dialog.Close()
+                    ' Closed without a licence: nothing more starts.
+                    If IsDisposed Then Return
                 Else
                     For Each license As ProductLicenseInfo In licMgr.getLicenses.Values
                         ' Warns for each non-permanent, unexpired licence with 0 to 15 days left:

@@ -19,6 +19,8 @@ Public Class frmSplashScreen
     End Sub
 
     Private Sub tmrClose_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrClose.Tick
+        ' A start-up dialog keeps the splash disabled while it is open, and Mono ignores Close then: it waits for the next tick.
+        If Not Enabled Then Return
         tmrClose.Stop()
         Close()
     End Sub
