@@ -7,7 +7,7 @@ Imports WeifenLuo.WinFormsUI.Docking
 Public Class LicenceCheckScenario
     ' args(1): the answers to the start-up dialogs, e.g. "Yes,Cancel".
     Public Shared Sub Run(ByVal args As String())
-        Dim answers As DialogResult() = Array.ConvertAll(args(1).Split(","c), Function(a) CType([Enum].Parse(GetType(DialogResult), a), DialogResult))
+        Dim answers As DialogResult() = ParseAnswers(args(1))
         RunMainWindow(answers, Sub(main)
                                    ' A licensed plug-in without a key does not open; No declines the request.
                                    Dim refusal As New ModalAnswer(DialogResult.No)
@@ -24,7 +24,7 @@ Public Class ProgramStartScenario
     ' after the start is ended here.
     Public Shared Sub Run(ByVal args As String())
         If args.Length > 2 Then Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Classes\.clv", False) Else RegistryUtil.setFileAssociations()
-        Dim answers As DialogResult() = Array.ConvertAll(args(1).Split(","c), Function(a) CType([Enum].Parse(GetType(DialogResult), a), DialogResult))
+        Dim answers As DialogResult() = ParseAnswers(args(1))
         Dim answer As New ModalAnswer(answers) With {.Hold = 3000}
         Dim data As AppDomain = AppDomain.CurrentDomain
         Dim started As DateTime = DateTime.Now

@@ -138,6 +138,11 @@ Public Module Program
         Return obj.GetType().GetField(strName, flags).GetValue(obj)
     End Function
 
+    ' The answers to the start-up dialogs as a scenario's argument gives them, e.g. "Yes,Cancel".
+    Public Function ParseAnswers(ByVal strAnswers As String) As DialogResult()
+        Return Array.ConvertAll(strAnswers.Split(","c), Function(a) CType([Enum].Parse(GetType(DialogResult), a), DialogResult))
+    End Function
+
     ' Runs the main window as the program does, answering the start-up dialogs in turn; once
     ' they are answered, act runs on the window, which is then closed.
     Public Sub RunMainWindow(ByVal answers As DialogResult(), ByVal act As Action(Of Form))
