@@ -117,6 +117,32 @@ Public Class PluginTests
     End Sub
 
     <Fact>
+    Public Sub ManagerSearchesNoFolderOutsideTheProgramsAndNeedsNoPluginsFolder()
+        ' A working directory elsewhere that holds plug-in libraries adds none of them.
+        Dim foreign As String = Path.Combine(Path.GetTempPath(), "synergy-foreign-cwd")
+        Directory.CreateDirectory(foreign)
+        File.Copy(TestExe, Path.Combine(foreign, "Foreign.dll"), True)
+        Dim strOld As String = Directory.GetCurrentDirectory()
+        Directory.SetCurrentDirectory(foreign)
+        Try
+            InEntryDomain(Sub(domain) Assert.Equal("Mu,Alpha,Zeta", domain.GetData("plugins")))
+        Finally
+            Directory.SetCurrentDirectory(strOld)
+        End Try
+        ' A program folder without plugins/ gets a manager with no plug-ins.
+        Dim bare As String = Path.Combine(Path.GetTempPath(), "synergy-no-plugins", Path.GetFileName(TestExe))
+        Directory.CreateDirectory(Path.GetDirectoryName(bare))
+        File.Copy(TestExe, bare, True)
+        Dim entry As AppDomain = AppDomain.CreateDomain("bare", Nothing, New AppDomainSetup With {.ApplicationBase = Path.GetDirectoryName(TestExe)})
+        Try
+            entry.ExecuteAssembly(bare)
+            Assert.Equal("", entry.GetData("plugins"))
+        Finally
+            AppDomain.Unload(entry)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OpenNewFormTitlesAndHandsTheFormToTheOwner()
         Dim owner As New RecordingOwner
         Dim plugin As New TestPlugin

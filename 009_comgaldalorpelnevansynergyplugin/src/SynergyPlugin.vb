@@ -122,6 +122,7 @@ Public MustInherit Class SynergyPlugin
                             End If
                         Else
                             Dim strError As String = "Type '" & tForm.Name & "' from plugin '" & getPluginName() & "' is not a subclass of SynergyForm."
+                            MessageBox.Show(strError)
                         End If
                     End If
 

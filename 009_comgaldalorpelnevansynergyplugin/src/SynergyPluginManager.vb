@@ -130,14 +130,14 @@ Public Class SynergyPluginManager
         Dim dirPlugins As New DirectoryInfo(modAppUtil.getApplicationDirectory() + "\plugins")
 
         arrPlugins.Clear()
-        loadPlugins(dirPlugins)
+        If dirPlugins.Exists Then loadPlugins(dirPlugins)
 
         ' These following lines assume run from project plugins!
         Dim tmpApplicationDir As New DirectoryInfo(modAppUtil.getApplicationDirectory())
         Dim tmpCurrentWorkingDir As New DirectoryInfo(System.IO.Directory.GetCurrentDirectory())
 
-        ' Two directories are equal if they share the same full path name. Comparisons are case sensitive.
-        If (tmpApplicationDir.FullName <> tmpCurrentWorkingDir.FullName) Then
+        ' Only a working directory inside the application directory is searched too (case sensitive).
+        If tmpCurrentWorkingDir.FullName.StartsWith(tmpApplicationDir.FullName & Path.DirectorySeparatorChar) Then
             loadPlugins(tmpCurrentWorkingDir)
         End If
     End Sub
