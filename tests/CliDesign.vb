@@ -1,8 +1,8 @@
 ' A design made for the CLI scripts' command rules: MakeDesign's two controllers with a root
-' aggregate, a mirrored RAID4 aggregate, volumes with every option, qtrees, an NFS export, CIFS
-' shares with access, iGroups with initiators, mapped LUNs, SnapDrive LUNs for a host and a
+' aggregate, a mirrored RAID4 aggregate, one of a disk type not in the hardware data, volumes with every option, qtrees, an NFS export, CIFS
+' shares with access (and an access row for no share), iGroups with initiators, mapped LUNs, SnapDrive LUNs for a host and a
 ' cluster, SnapMirror and SnapVault between the controllers, an IP space, a vFiler, and a Cisco
-' and a Brocade FC switch with zones.
+' and a Brocade FC switch with zones, and a second Cisco switch with a VSAN of its own.
 Public Module CliDesign
     Public Sub MakeCliDesign()
         MakeDesign()
@@ -14,6 +14,7 @@ Public Module CliDesign
         With Aggr("aggr0") : .RootAggr = True : .RGSize = 16 : End With
         NASAW_Utils.Create_Aggregate(FilerDS, "filer2", "aggrm", 8, "500GB SATA", 0, True)
         With Aggr("aggrm") : .RAIDType = "RAID4" : .RGSize = 8 : End With
+        NASAW_Utils.Create_Aggregate(FilerDS, "filer2", "aggrx", 6, "999GB XX")
 
         NASAW_Utils.Create_Flexvol(FilerDS, "filer1", "vol0", "aggr0", 20, "GB")
         With Vol("vol0") : .RootVolume = True : .HourlySchedule = "" : End With
@@ -39,6 +40,7 @@ Public Module CliDesign
         FilerDS.ACL.AddACLRow(share.CIFSShareID, "DOM\admins", "Change")
         share = AddShare(2, "pub", "vol2", Nothing)
         FilerDS.ACL.AddACLRow(share.CIFSShareID, "Everyone", "Full Control")
+        FilerDS.ACL.AddACLRow(99, "DOM\nobody", "Read")
 
         ' Hosts for SnapDrive: winhost, and the nodes of cluster wincl.
         FilerDS.Host.AddHostRow("nodeA", "Windows", "wincl", "")
@@ -110,6 +112,10 @@ Public Module CliDesign
         zone = FilerDS.Zone.AddZoneRow(bro.SwitchID, 0, "z_winhost")
         FilerDS.ZoneMember.AddZoneMemberRow(zone.ZoneID, hba1, ASPEN_Globals.NodeType.HBA, False)
         FilerDS.ZoneMember.AddZoneMemberRow(zone.ZoneID, p0d.PortID, ASPEN_Globals.NodeType.FCPort, False)
+        ' mds2: a free port in VSAN 20, and winhost's hba2 on a port with no VSAN.
+        Dim mds2 As FilerDataSet.FCSwitchRow = FilerDS.FCSwitch.AddFCSwitchRow("mds2", "Cisco", "MDS9124")
+        FilerDS.FCSwitchPort.AddFCSwitchPortRow(mds2.SwitchID, -1, "1", 0, 0, -1, -1, 20)
+        FilerDS.FCSwitchPort.AddFCSwitchPortRow(mds2.SwitchID, -1, "2", 0, 0, DBHelper.GetHBAIDbyName("winhost", "hba2"), ASPEN_Globals.NodeType.HBA, 0).SetVSANNull()
     End Sub
 
     Public Function Aggr(ByVal strName As String) As FilerDataSet.AggregateRow

@@ -103,17 +103,18 @@ Public Class CliCommandRuleTests
         Assert.Equal(2, scripts.Titles.Count)
         Assert.Equal("Validate Output", scripts.Titles.Last())
         Assert.Equal({"bro1_switchconfig.txt", "bro1_zoning.txt", "filer1_cmds.txt", "filer1_snapmirror_init.txt", "filer2_cmds.txt",
-                      "filer2_snapmirror.conf", "filer2_snapmirror_init.txt", "mds1_switchconfig.txt", "mds1_zoning.txt",
+                      "filer2_snapmirror.conf", "filer2_snapmirror_init.txt", "mds1_switchconfig.txt", "mds1_zoning.txt", "mds2_switchconfig.txt",
                       "wincl_snapdrive.txt", "winhost_snapdrive.txt"}, scripts.Files.Keys.OrderBy(Function(s) s, StringComparer.Ordinal).ToArray())
     End Sub
 
-    ' Creates before snap reserves; a root aggregate is grown; FC drives get -R; RAID4 and -m.
+    ' Creates before snap reserves; a root aggregate is grown; FC drives get -R; RAID4 and -m; a
+    ' disk type not in the hardware data gives the disk count alone.
     <Fact>
     Public Sub AggregateCommandsComeFirst()
         Assert.Equal({"aggr create aggr1  -r 0 -t raid_dp  -R 15K 14@272g", "aggr options aggr0 raidsize 16", "aggr add aggr0 13@272g",
                       "snap reserve -A aggr1 5", "snap reserve -A aggr0 0"}, scripts.Files("filer1_cmds.txt").Take(5).ToArray())
-        Assert.Equal({"aggr create aggr1  -r 0 -t raid_dp 14@423g", "aggr create aggrm -m -r 8 -t raid4 8@423g",
-                      "snap reserve -A aggr1 5", "snap reserve -A aggrm 0"}, scripts.Files("filer2_cmds.txt").Take(4).ToArray())
+        Assert.Equal({"aggr create aggr1  -r 0 -t raid_dp 14@423g", "aggr create aggrm -m -r 8 -t raid4 8@423g", "aggr create aggrx  -r 0 -t raid_dp 6",
+                      "snap reserve -A aggr1 5", "snap reserve -A aggrm 0", "snap reserve -A aggrx 0"}, scripts.Files("filer2_cmds.txt").Take(6).ToArray())
     End Sub
 
     ' Every create first; options on and off; a root volume is sized; a 0-size volume gets only sis.
@@ -196,14 +197,17 @@ Public Class CliCommandRuleTests
         Assert.DoesNotContain(scripts.Files("filer2_cmds.txt"), Function(l) l.StartsWith("ipspace") OrElse l.StartsWith("vfiler"))
     End Sub
 
-    ' Cisco: VSANs other than 1 created, each VSAN's interfaces (module slot/port), then aliases
-    ' with their port's VSAN; one zoning session.
+    ' Cisco: a switch's own VSANs other than 1 created, each VSAN's interfaces (module slot/port)
+    ' in one VSAN database session, then aliases with their port's VSAN (1 for none); one zoning session.
     <Fact>
     Public Sub CiscoSwitchCommands()
         Assert.Equal({"conf t", "vsan database", "vsan 10", "vsan 10 name VSAN_10", "exit", "end",
-                      "conf t", "conf t", "vsan database", "vsan 10", "vsan 10 interface fc1/1, fc1/2", "exit", "vsan 1", "vsan 1 interface fc2/3", "exit", "end",
+                      "conf t", "conf t", "vsan database", "vsan 10", "vsan 10 interface fc1/1, fc1/2", "vsan 1", "vsan 1 interface fc2/3", "exit", "end",
                       "conf t", "fcalias name STO_filer1_0c vsan 10", "member pwwn 50:0a:09:81:00:00:00:01", "exit",
                       "fcalias name SRV_host1_hba0 vsan 10", "member pwwn 10:00:00:00:c9:00:00:01", "exit", "end"}, scripts.Files("mds1_switchconfig.txt"))
+        Assert.Equal({"conf t", "vsan database", "vsan 20", "vsan 20 name VSAN_20", "exit", "end",
+                      "conf t", "conf t", "vsan database", "vsan 20", "vsan 20 interface fc1/1", "exit", "end",
+                      "conf t", "fcalias name SRV_winhost_hba2 vsan 1", "member pwwn " & hba2, "exit", "end"}, scripts.Files("mds2_switchconfig.txt"))
         Dim zoning As String() = scripts.Files("mds1_zoning.txt")
         Assert.Equal({"conf t", "zone name z_host1 vsan 10", "member fcalias SRV_host1_hba0", "member fcalias STO_filer1_0c", "exit", "end"}, zoning)
     End Sub

@@ -26,9 +26,10 @@ Module CLI_Aggregates
             hostname = GetHostnamebyFilerID(AggrRow.FilerID)
             textfilename = hostname & "_cmds.txt"
 
-            ' FindByName returns Nothing for a disk type that has no matching row. The DDRow.Type
-            ' access below then throws, which ends the output for all remaining aggregates.
+            ' FindByName returns Nothing for a disk type that has no matching row; the command then
+            ' gives the disk count alone, with no size and no RPM option.
             DDRow = HardwareDS.DiskDrives.FindByName(AggrRow.DiskType)
+            Dim disksize As String = If(DDRow Is Nothing, "", "@" & DDRow.ONTAPSize)
 
             ' Any RAIDType other than RAID4 or RAID0 falls back to raid_dp.
             Dim raidtype As String = "raid_dp"
@@ -42,7 +43,7 @@ Module CLI_Aggregates
 
             ' Only FC drives get the RPM option. The disk-type and mirror strings otherwise stay
             ' empty and leave only spacing in the command.
-            If DDRow.Type = "FC" Then disktype = " -R " & DDRow.RPM & " "
+            If DDRow IsNot Nothing AndAlso DDRow.Type = "FC" Then disktype = " -R " & DDRow.RPM & " "
             If AggrRow.SyncMirrored = True Then syncmirror = "-m"
 
             ' A root aggregate is not created but grown: its raid size is set first, then disks
@@ -51,10 +52,10 @@ Module CLI_Aggregates
 
                 cli_cmd = "aggr options " & AggrRow.Name & " raidsize " & AggrRow.RGSize
                 print_to_file(textfilename, cli_cmd)
-                cli_cmd = "aggr add " & AggrRow.Name & " " & AggrRow.Disks - 3 & "@" & DDRow.ONTAPSize
+                cli_cmd = "aggr add " & AggrRow.Name & " " & AggrRow.Disks - 3 & disksize
 
             Else
-                cli_cmd = "aggr create " & AggrRow.Name & " " & syncmirror & " -r " & AggrRow.RGSize & " -t " & raidtype & " " & disktype & AggrRow.Disks & "@" & DDRow.ONTAPSize
+                cli_cmd = "aggr create " & AggrRow.Name & " " & syncmirror & " -r " & AggrRow.RGSize & " -t " & raidtype & " " & disktype & AggrRow.Disks & disksize
             End If
             print_to_file(textfilename, cli_cmd)
 

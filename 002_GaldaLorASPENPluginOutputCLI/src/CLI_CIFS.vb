@@ -46,9 +46,9 @@ Module CLI_CIFS
 
         For Each ACLRow As ASPEN_Utils.FilerDataSet.ACLRow In FilerDS.ACL
             ' Each ACL row is matched to its share to get the controller and share name. An ACL
-            ' whose CIFSShareID has no share leaves share as Nothing and throws, stopping the
-            ' remaining CIFS output.
+            ' whose CIFSShareID has no share gets no line.
             share = FilerDS.CIFSShare.FindByCIFSShareID(ACLRow.CIFSShareID)
+            If share Is Nothing Then Continue For
             hostname = GetHostnamebyFilerID(share.FilerID)
             textfilename = hostname & "_cmds.txt"
             cli_cmd = "cifs access " & share.Name & " " & ACLRow.ACLUserGroup & " " & ACLRow.ACLRight

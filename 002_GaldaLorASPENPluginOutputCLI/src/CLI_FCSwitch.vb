@@ -79,10 +79,10 @@ Module CLI_FCSwitch
                     cmd = "alicreate """ & DBHelper.CreateSANAlias(oSwitchPortRow.ConnectedItemID, oSwitchPortRow.ConnectedItemType) & """, """ & strConnectedDevicePWWN & """"
                     CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
                 ElseIf DBHelper.IsCiscoSwitch(oSwitchPortRow.SwitchID) Then  ' Cisco
-                    ' These three lines form one block: the alias is tagged with this port's VSAN,
-                    ' its member address follows, and "exit" returns to config mode before the
-                    ' next alias.
-                    cmd = "fcalias name " & DBHelper.CreateSANAlias(oSwitchPortRow.ConnectedItemID, oSwitchPortRow.ConnectedItemType) & " vsan " & oSwitchPortRow.VSAN
+                    ' These three lines form one block: the alias is tagged with this port's VSAN
+                    ' (1 when it has none), its member address follows, and "exit" returns to
+                    ' config mode before the next alias.
+                    cmd = "fcalias name " & DBHelper.CreateSANAlias(oSwitchPortRow.ConnectedItemID, oSwitchPortRow.ConnectedItemType) & " vsan " & If(oSwitchPortRow.IsVSANNull, 1, oSwitchPortRow.VSAN)
                     CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
                     cmd = "member pwwn " & strConnectedDevicePWWN
                     CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
@@ -235,9 +235,9 @@ Module CLI_FCSwitch
 
                 'Loop thru all ports in this switch, add vsan membership info into the dctVSANMembership
                 Dim OSwitchPortRow As FilerDataSet.FCSwitchPortRow
-                ' Walks every row of FCSwitchPort with no SwitchID filter, so each switch's
-                ' dictionary is built from the whole port table.
+                ' Walks the rows of FCSwitchPort that belong to this switch.
                 For Each OSwitchPortRow In ASPEN_Globals.FilerDS.FCSwitchPort
+                    If OSwitchPortRow.SwitchID <> oSwitchRow.SwitchID Then Continue For
 
                     ' Only treat those ports whose VSAN is defined (non-null)
                     ' For those ports whose VSAN is not defined, the assumption is this port does not belong to any VSAN.
@@ -283,18 +283,17 @@ Module CLI_FCSwitch
 
                     'Get the VDI name for this swithc; this will be the cli prompt
                     strSwitchName = DBHelper.GetSwitchNameBySwitchID(oSwitchRow.SwitchID)
-                    ' For VSAN 2 this writes "vsan 2", then "vsan 2 interface fc1/1, fc2/1", then
-                    ' "exit".
+                    ' For VSAN 2 this writes "vsan 2", then "vsan 2 interface fc1/1, fc2/1".
                     cmd = "vsan " & node.Key
                     CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
                     cmd = "vsan " & node.Key & " interface " & node.Value
                     CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
 
-                    'Closeout the section for this node by going back to vsan db mode
-                    cmd = "exit"
-                    CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
-
                 Next 'next VSAN node in the  dictionary
+
+                'Closeout the vsan db mode once every VSAN is done
+                cmd = "exit"
+                CLI_Output_Engine.print_to_file(strSwitchFile, cmd)
 
 
                 ' One "end" per fcalias-style switch closes the session opened for the membership
@@ -316,7 +315,7 @@ Module CLI_FCSwitch
         Dim strSwitchFile As String = ""
         Dim strSwitchName As String
 
-        ' Create a list of unique VSAN ids' across all Cisco switches
+        ' Create a list of unique VSAN ids' of each Cisco switch
         Dim lstVSAN As New List(Of Long)
 
         Dim oSwitchRow As FilerDataSet.FCSwitchRow
@@ -324,11 +323,12 @@ Module CLI_FCSwitch
         For Each oSwitchRow In ASPEN_Globals.FilerDS.FCSwitch
 
             If DBHelper.IsCiscoSwitch(oSwitchRow.SwitchID) Then     ' For Cisco switches
-                ' The list is cleared for each switch, and the port loop below again covers every
-                ' FCSwitchPort row regardless of switch.
+                ' The list is cleared for each switch, and the port loop below covers this
+                ' switch's FCSwitchPort rows.
                 lstVSAN.Clear()
                 ' Find out all the unique VSAN ids from the switch ports
                 For Each OSwitchPortRow In ASPEN_Globals.FilerDS.FCSwitchPort
+                    If OSwitchPortRow.SwitchID <> oSwitchRow.SwitchID Then Continue For
                     If Not OSwitchPortRow.IsVSANNull Then  ' Only treat those ports whose VSAN is defined (non-null)
                         ' VSAN 1 is the switch's default VSAN, so it is never created here. The
                         ' Contains check keeps the list distinct, in the order each VSAN is first

@@ -177,13 +177,13 @@ Public Module CLI_Output_Engine
             ' line of a run replaces whatever an earlier run left there.
             open_file_writers(open_files) = New System.IO.StreamWriter(FullOutputPath)
             open_file_list(open_files) = outputfile
+            open_files += 1
             Try
-                open_file_writers(open_files).WriteLine(output)
+                open_file_writers(open_files - 1).WriteLine(output)
             Catch ex As Exception
-                MsgBox("Could not write output to " & FullOutputPath & "(" & open_files & ")" & Chr(10) & "(" & output & ")" & Chr(10) & ex.StackTrace)
+                MsgBox("Could not write output to " & FullOutputPath & "(" & open_files - 1 & ")" & Chr(10) & "(" & output & ")" & Chr(10) & ex.StackTrace)
                 cleanup_open_files()
             End Try
-            open_files += 1
         End If
 
     End Sub
