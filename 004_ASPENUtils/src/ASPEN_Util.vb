@@ -193,9 +193,8 @@ Public Module ASPEN_Util
         If Value Is Nothing Or Value = "" Then
             cbox.SelectedIndex = -1
         Else
-            ' For the standard ComboBox, FindString matches the first item that begins with Value,
-            ' ignoring case. "Dis" could therefore select "Disk 1".
-            Dim idx As Long = cbox.FindString(Value)
+            ' FindStringExact matches the first item equal to Value, ignoring case.
+            Dim idx As Long = cbox.FindStringExact(Value)
             If idx < 0 Then
                 ' Throwing rather than leaving the old selection makes a missing value visible to
                 ' the caller instead of silently keeping stale data.
@@ -212,7 +211,7 @@ Public Module ASPEN_Util
         If Value Is Nothing Or Value = "" Then
             cbox.SelectedIndex = -1
         Else
-            Dim idx As Long = cbox.FindString(Value)
+            Dim idx As Long = cbox.FindStringExact(Value)
             If idx < 0 Then
                 Throw New Exception("SetComboBoxValue: Can't find string (" & Value & ") in ComboBox (" & cbox.Name & ")")
             End If
@@ -464,9 +463,9 @@ Public Module ASPEN_Util
         Dim SaveDir = GenerateSaveDir(Basedir, Company, Project) & "\" & "RecentSaveFiles"
         Dim BackupFile As String
         Dim FileTime As DateTime = DateTime.Now
-        ' The timestamp becomes the version part of the name. Its components are concatenated
-        ' without zero padding, with one-second resolution.
-        BackupFile = GenerateSaveFileName(Basedir, Company, Project, FileTime.Year & FileTime.Month & FileTime.Day & "_" & FileTime.Hour & FileTime.Minute & FileTime.Second)
+        ' The timestamp becomes the version part of the name, zero padded (yyyyMMdd_HHmmss), with
+        ' one-second resolution.
+        BackupFile = GenerateSaveFileName(Basedir, Company, Project, FileTime.ToString("yyyyMMdd_HHmmss"))
 
         Dim BackupFilePath = SaveDir & "\" & BackupFile
 
@@ -584,8 +583,8 @@ Public Module ASPEN_Util
         If Not m Is Nothing Then
             ' VB strings have no escapes, so this turns each pair of backslashes into one.
             ' "C:\out\Co\Proj\\RecentSaveFiles" becomes "...\Proj\RecentSaveFiles". A run of four
-            ' backslashes becomes two, not one.
-            filename = filename.Replace("\\", "\")
+            ' backslashes becomes two, not one. A network path keeps its leading pair.
+            filename = If(filename.StartsWith("\\"), "\", "") & filename.Replace("\\", "\")
         End If
 
         Return filename

@@ -1341,7 +1341,7 @@ NextRow:
 
 			' Make sure we are not using any existing cabinet/slot combo
 			' for this shelf.
-			If ASPEN_Util.CabinetCollision(cabinet, slot, RU, shelf.Cabinet, shelf.CabinetSlot, 3) Then
+			If shelfmod.DiskShelfID <> DiskShelfID AndAlso ASPEN_Util.CabinetCollision(cabinet, slot, RU, shelf.Cabinet, shelf.CabinetSlot, 3) Then
 				' Found a collision.
 				Return True
 			End If
@@ -1413,7 +1413,7 @@ NextRow:
 
 			' Make sure we are not using any existing cabinet/slot combo
 			' for this shelf.
-			If ASPEN_Util.CabinetCollision(cabinet, slot, RU, shelfmod.Cabinet, shelfmod.CabinetSlot, 3) Then
+			If shelfmod.DiskShelfID <> diskShelfID AndAlso ASPEN_Util.CabinetCollision(cabinet, slot, RU, shelfmod.Cabinet, shelfmod.CabinetSlot, 3) Then
 				' Found a collision.
 				Return True
 			End If

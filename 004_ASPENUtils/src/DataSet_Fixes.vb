@@ -21,8 +21,8 @@ Public Module DataSet_Fixes
             ' nothing.
             If LunR.PresetValue = "iGroup" And LunR.IsiGroupIDNull Then
                 ' The filter is built by joining text, so MappedTo is inserted into the expression
-                ' as a quoted literal.
-                igroupRA = ASPEN_Globals.FilerDS.iGroup.Select("FilerID = " & LunR.FilerID & " AND Name = '" & LunR.MappedTo & "'")
+                ' as a quoted literal, its apostrophes doubled.
+                igroupRA = ASPEN_Globals.FilerDS.iGroup.Select("FilerID = " & LunR.FilerID & " AND Name = '" & LunR.MappedTo.Replace("'", "''") & "'")
                 'Consider LUNs in cluster's iGroups.  Such LUN would name its own iGroup's name,
                 'probably. Yes this is Preset=iGroup without matching iGroup record. Supported. 
 
