@@ -125,7 +125,7 @@ Public Class WordDocumentTests
                           Assert.Equal(StorageDesignStudioPlugin.PLUGIN_ID & ":" & CInt(MetricCode.SDS_DocOutput) & ":Acme/Refresh", domain.GetData("metrics"))
                           Dim doc As String = CStr(domain.GetData("doc"))
                           Assert.NotNull(doc)
-                          ' The design's values merged, a row each; the sections of empty tables removed.
+                          ' The design's values merged, a row each; the sections of empty tables (several in a row) removed.
                           For Each strWanted As String In {"#property _SiteName=HQ", "Storage Design: Refresh", "Prepared for Acme, 1 Main St", "Controller filer1: FAS3050",
                                                            "Controller filer2: FAS3050", "14 x 300GB FC, RAID-DP, usable 908 GB", "Volume vol2 on aggr1: 200 GB", "LUN lun1: 0 GB, windows"}
                               Assert.Contains(strWanted, doc)
@@ -133,6 +133,8 @@ Public Class WordDocumentTests
                           For Each strGone As String In {"MERGEFIELD", "DOCPROPERTY", "SnapDrive", "Disk allocation", "FC Zoning", "CIFS Shares"}
                               Assert.DoesNotContain(strGone, doc)
                           Next
+                          ' A later module's first paragraph joins the paragraph before it, once.
+                          Assert.Single(Text.RegularExpressions.Regex.Matches(doc, "Storage Controllers"))
                           Assert.False(CBool(domain.GetData("views")))
                       End Sub, "WordScenario", "Generate")
     End Sub

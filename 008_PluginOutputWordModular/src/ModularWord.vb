@@ -140,7 +140,8 @@ Public Module ModularWord
     ''' </summary>
     Public Sub CycleBookmarks(ByVal myDoc As Document, ByVal fds As FilerDataSet)
         Dim bkmrk As Bookmark
-        For Each bkmrk In myDoc.Range.Bookmarks
+        ' Looped over a copy, since each removal changes the document's live bookmark collection.
+        For Each bkmrk In myDoc.Range.Bookmarks.ToArray()
             If Not Left(bkmrk.Name, 1) = "_" Then
             'Is there a table with the same name as this bookmark
                 If (Not fds.Tables(bkmrk.Name) Is Nothing) Then
@@ -204,13 +205,15 @@ Public Module ModularWord
 
                         Dim firstParagraph As Paragraph = CType(dstSection.Body.FirstParagraph.Clone(True), Paragraph)
                         Dim lastParagraph As Paragraph = destDoc.LastSection.Body.LastParagraph
+                        ' It joins lastParagraph below, so it is not appended a second time.
+                        dstSection.Body.FirstParagraph.Remove()
 
                         destDoc.LastSection.AppendContent(dstSection)
 
                         ' At this stage the section gets combined with the previous one, we want to preserve it
-                        For Each para as Node In firstParagraph.ChildNodes
-                            ' Child nodes of the source's first paragraph are also appended to the
-                            ' paragraph that ended destDoc before the merge.
+                        For Each para as Node In firstParagraph.ChildNodes.ToArray()
+                            ' Child nodes of the source's first paragraph (looped over a copy, as
+                            ' each is moved) go on the paragraph that ended destDoc before the merge.
                             lastParagraph.AppendChild(para)
                         Next
 

@@ -37,10 +37,10 @@ Namespace Aspose.Words
         Inherits Node
         Friend ReadOnly Children As New List(Of Node)
 
-        ''' <summary>The child nodes as they are now (a copy, so moving them while looping is safe).</summary>
+        ''' <summary>The child nodes themselves, live as in Aspose.Words: moving or removing them while looping them breaks the loop.</summary>
         Public ReadOnly Property ChildNodes As List(Of Node)
             Get
-                Return New List(Of Node)(Children)
+                Return Children
             End Get
         End Property
 

@@ -63,7 +63,7 @@ Namespace Aspose.Words
 
         ' Drops the region's markers and puts the row's values in place of the fields named after its columns.
         Private Shared Sub FillParagraph(ByVal para As Paragraph, ByVal row As DataRow, ByVal strTable As String)
-            For Each fld As Field In para.ChildNodes.OfType(Of Field)()
+            For Each fld As Field In para.ChildNodes.OfType(Of Field)().ToArray()
                 If fld.Kind <> "MERGEFIELD" Then Continue For
                 If String.Equals(fld.Name, "TableStart:" & strTable, StringComparison.OrdinalIgnoreCase) OrElse
                    String.Equals(fld.Name, "TableEnd:" & strTable, StringComparison.OrdinalIgnoreCase) Then

@@ -9,16 +9,24 @@ Namespace Aspose.Words
             doc = owner
         End Sub
 
-        ''' <summary>The document's bookmarks as they are now, in document order.</summary>
-        Public ReadOnly Property Bookmarks As List(Of Bookmark)
+        ''' <summary>
+        ''' The document's bookmarks in document order, live as in Aspose.Words: each step of a loop takes the
+        ''' next by position among the bookmarks there are then, so removing one while looping skips the one after.
+        ''' </summary>
+        Public ReadOnly Iterator Property Bookmarks As IEnumerable(Of Bookmark)
             Get
-                Dim found As New List(Of Bookmark)
-                Dim inlines As List(Of Node) = doc.Paragraphs().SelectMany(Function(p) p.Children).ToList()
-                For Each bs As BookmarkStart In inlines.OfType(Of BookmarkStart)()
-                    Dim be As BookmarkEnd = inlines.OfType(Of BookmarkEnd)().FirstOrDefault(Function(e) e.Name = bs.Name)
-                    If be IsNot Nothing Then found.Add(New Bookmark(doc, bs, be))
-                Next
-                Return found
+                Dim i As Integer = 0
+                Do
+                    Dim found As New List(Of Bookmark)
+                    Dim inlines As List(Of Node) = doc.Paragraphs().SelectMany(Function(p) p.Children).ToList()
+                    For Each bs As BookmarkStart In inlines.OfType(Of BookmarkStart)()
+                        Dim be As BookmarkEnd = inlines.OfType(Of BookmarkEnd)().FirstOrDefault(Function(e) e.Name = bs.Name)
+                        If be IsNot Nothing Then found.Add(New Bookmark(doc, bs, be))
+                    Next
+                    If i >= found.Count Then Return
+                    Yield found(i)
+                    i += 1
+                Loop
             End Get
         End Property
 
