@@ -40,6 +40,17 @@ Public Class WordScenario
                 Pick(frm, "Aggregates") : Handle(frm, "TreeViewAdv1_DoubleClick")
                 steps.Add(Chosen(frm))
                 data.SetData("steps", String.Join("|", steps))
+            Case "Again"
+                Pick(frm, "Volumes") : Handle(frm, "TreeViewAdv1_Click") : Button(frm, "Button_Add").PerformClick() : Button(frm, "Button_Add").PerformClick()
+                Pick(frm, "LUNs") : Handle(frm, "TreeViewAdv1_DoubleClick")
+                Dim steps As New List(Of String) From {Chosen(frm)}
+                Tree(frm, 2).SelectedNode = Tree(frm, 2).Nodes(0) : Handle(frm, "TreeViewAdv2_Click")
+                For Each strButton As String In {"Button_Remove", "Button_Remove", "Button_Remove", "Button_Down"}
+                    Button(frm, strButton).PerformClick()
+                Next
+                Handle(frm, "TreeViewAdv2_Click")
+                steps.Add(Chosen(frm))
+                data.SetData("steps", String.Join("|", steps))
             Case "Preset"
                 Dim combo As ComboBox = CType(Member(frm, "ComboBox1"), ComboBox)
                 combo.SelectedIndex = combo.FindStringExact("SAN Summary")
@@ -107,6 +118,12 @@ Public Class WordDocumentTests
                                         "Aggregates,RDS_Title,Volumes / Aggregates,RDS_Title,Volumes / False",
                                         "Aggregates,RDS_Title / Aggregates,RDS_Title / False"}, CStr(domain.GetData("steps")).Split("|"c))
                       End Sub, "WordScenario", "List")
+    End Sub
+
+    ' Add again on an added module, and Remove, Down and a click on the right tree once it is empty.
+    <Fact>
+    Public Sub ClicksAgainDoNothing()
+        InEntryDomain(Sub(domain) Assert.Equal("Volumes,LUNs / LUNs,Volumes / False| /  / False", domain.GetData("steps")), "WordScenario", "Again")
     End Sub
 
     <Fact>

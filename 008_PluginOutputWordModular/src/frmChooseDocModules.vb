@@ -189,9 +189,13 @@ Public Class frmChooseDocModules
     End Sub
 
     ''' <summary>
-    ''' Add_Doc handles a missing selection itself with a message.
+    ''' Add_Doc handles a missing selection itself with a message; a selected node already added
+    ''' (disabled) is not added again.
     ''' </summary>
     Private Sub Button_Add_Click(sender As Object, e As EventArgs) Handles Button_Add.Click
+        If Me.TreeViewAdv1.SelectedNode IsNot Nothing AndAlso Me.TreeViewAdv1.SelectedNode.Enabled = False Then
+            Exit Sub
+        End If
         Add_Doc(Me.TreeViewAdv1.SelectedNode)
         UpdateMe()
 
@@ -205,7 +209,7 @@ Public Class frmChooseDocModules
 
     ''' <summary>
     ''' The copy shares the original's DocInfo, and disabling the original stops the same module
-    ''' being added twice, since both the click and double-click handlers refuse disabled nodes.
+    ''' being added twice, since the click, double-click and Add handlers refuse disabled nodes.
     ''' </summary>
     Private Sub Add_Doc(tn1 As TreeNodeAdv)
         If tn1 Is Nothing Then
@@ -224,12 +228,15 @@ Public Class frmChooseDocModules
     End Sub
 
     ''' <summary>
-    ''' The left original is found by text and Doc type only; the right node is removed only when
-    ''' such a node is found.
+    ''' With no node to remove it does nothing. The left original is the module node with the same
+    ''' file path; the right node is removed only when such a node is found.
     ''' </summary>
     Private Sub Remove_Doc(tn2 As TreeNodeAdv)
+        If tn2 Is Nothing Then
+            Exit Sub
+        End If
 
-        Dim tn1 As TreeNodeAdv = FindTreeNode(tn2.Text, DocType.Doc, Me.TreeViewAdv1.Root)
+        Dim tn1 As TreeNodeAdv = Me.TreeViewAdv1.Nodes.Cast(Of TreeNodeAdv)().SelectMany(Function(g) g.Nodes.Cast(Of TreeNodeAdv)()).FirstOrDefault(Function(n) CType(n.Tag, DocInfo).Doc = CType(tn2.Tag, DocInfo).Doc)
         If tn1 Is Nothing Then
         Else
             tn1.Enabled = True
@@ -245,6 +252,9 @@ Public Class frmChooseDocModules
     ''' sibling.
     ''' </summary>
     Private Sub TreeViewAdv2_Click(sender As Object, e As EventArgs) Handles TreeViewAdv2.Click
+        If Me.TreeViewAdv2.SelectedNode Is Nothing Then
+            Exit Sub
+        End If
         Me.Button_Remove.Enabled = True
         Me.Button_Add.Enabled = False
         Me.TreeViewAdv1.SelectedNode = Nothing
@@ -266,6 +276,9 @@ Public Class frmChooseDocModules
     ''' </summary>
     Private Sub Button_Up_Click(sender As Object, e As EventArgs) Handles Button_Up.Click
         Dim tnMe As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = TreeViewAdv2.SelectedNode
+        If tnMe Is Nothing Then
+            Exit Sub
+        End If
         Dim tnPrev As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = tnMe.PrevNode
         If tnPrev Is Nothing Then
             Exit Sub
@@ -285,7 +298,13 @@ Public Class frmChooseDocModules
     Private Sub Button_Down_Click(sender As Object, e As EventArgs) Handles Button_Down.Click
 
         Dim tnMe As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = TreeViewAdv2.SelectedNode
+        If tnMe Is Nothing Then
+            Exit Sub
+        End If
         Dim tnNext As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = tnMe.NextNode
+        If tnNext Is Nothing Then
+            Exit Sub
+        End If
         tnMe.Move(tnNext, Syncfusion.Windows.Forms.Tools.NodePositions.After)
         TreeViewAdv2.SelectedNode = tnMe
         If tnMe.NextNode Is Nothing Then
