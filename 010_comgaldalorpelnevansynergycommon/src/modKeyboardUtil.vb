@@ -24,8 +24,8 @@ Public Module modKeyboardUtil
         retCode = ToAscii(CInt(uKeyCode), CInt(uScanCode), State, KeyTransBuffer, 0)
 
         ' The character comes from the first element of the buffer, which ReDim zero-filled, so if
-        ' nothing is written there the result is ChrW(0).
-        Return ChrW(KeyTransBuffer(0))
+        ' nothing is written there the result is ChrW(0). It is a byte of the ANSI code page.
+        Return Text.Encoding.Default.GetChars(New Byte() {CByte(KeyTransBuffer(0) And &HFF)})(0)
 
     End Function
 
