@@ -87,7 +87,10 @@ Public Class PortfolioFileMenuScenario
                 ' Save As writes the tree to the new file (AddExtension gives it .clv); No keeps the default.
                 ExchAnswer(Path.Combine(strDir, "copy"), DialogResult.OK, DialogResult.No)
                 ExchClick(main, "SavePortfolioAsToolStripMenuItem")
-                data.SetData("savedAs", ExchLabels(ExchTree().Nodes(0)) & "|" & ExchDefault())
+                ' A later Save writes the new file too.
+                CType(ExchTree().Nodes(0).Nodes(1).Tag, MyPortfolioNode).Label = "Vendors"
+                ExchClick(main, "SavePortfolioToolStripMenuItem1")
+                data.SetData("savedAs", ExchProjects().Text & "|" & ExchDefault())
                 ' Close with nothing changed asks nothing and gives New and Open back.
                 Dim closing As Form = ExchProjects()
                 ExchClick(main, "ClosePortfolioToolStripMenuItem")
@@ -97,8 +100,8 @@ Public Class PortfolioFileMenuScenario
                 ExchClick(main, "NewPortfolioToolStripMenuItem")
                 data.SetData("new", ExchProjects().Text & "|" & ExchLabels(ExchTree().Nodes(0)) & "|" & ExchDefault() & "|" & ExchMenus(main))
             End Sub)
-        Dim copy As MyPortfolioRoot = MyPortfolioNodeFactory.Instance.createFromXmlDocument(Path.Combine(strDir, "copy.clv"))
-        data.SetData("copy", String.Join(",", copy.Children.Select(Function(c) c.Label)))
+        Dim labels As Func(Of String, String) = Function(s) String.Join(",", MyPortfolioNodeFactory.Instance.createFromXmlDocument(Path.Combine(strDir, s)).Children.Select(Function(c) c.Label))
+        data.SetData("copy", labels("copy.clv") & "|" & labels("other.clv"))
         data.SetData("dir", strDir)
         Directory.Delete(strDir, True)
     End Sub
@@ -274,8 +277,8 @@ Public Class PortfolioExchangeTests
         InEntryDomain(Sub(domain)
                           Dim strDir As String = CStr(domain.GetData("dir"))
                           Assert.Equal("My Portfolio -- " & Path.Combine(strDir, "other.clv") & "|Modeling,Suppliers|" & Path.Combine(strDir, "other.clv") & "|00111", domain.GetData("opened"))
-                          Assert.Equal("Modeling,Suppliers|" & Path.Combine(strDir, "other.clv"), domain.GetData("savedAs"))
-                          Assert.Equal("Modeling,Suppliers", domain.GetData("copy"))
+                          Assert.Equal("My Portfolio -- " & Path.Combine(strDir, "copy.clv") & "|" & Path.Combine(strDir, "other.clv"), domain.GetData("savedAs"))
+                          Assert.Equal("Modeling,Vendors|Modeling,Suppliers", domain.GetData("copy"))
                           Assert.Equal("True|11000", domain.GetData("closedPortfolio"))
                           Assert.Equal("My Portfolio -- " & Path.Combine(strDir, "new.clv") & "|Modeling|" & Path.Combine(strDir, "new.clv") & "|00111", domain.GetData("new"))
                       End Sub, "PortfolioFileMenuScenario")

@@ -256,6 +256,10 @@ Public Class TreeClipboardScenario
                 ' The cut is pasted once.
                 d.SetData("menus", d.GetData("menus") & " / " & t.Items(t.RightClick("Acme")))
                 d.SetData("pasted", String.Join(",", t.Node("Beta").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text)))
+                ' Cancel in the choice of the authoritative result pastes nothing.
+                t.Click("Sizing A", "mnuPluginRootCopy", Nothing)
+                t.RightClick("Acme")
+                d.SetData("cancelled", t.Click("Acme", "mnuPasteSolution", Nothing, DialogResult.Cancel))
             End Sub)
         d.SetData("saved", PortfolioTree.Outline(saved))
         Dim copy As MyPortfolioSolution = CType(saved.Children(1).Children(2), MyPortfolioSolution)
@@ -459,6 +463,7 @@ Public Class PortfolioTreeTests
                           Assert.Contains("|Copy|-Paste|", menus(3))
                           Assert.Equal("ONTAP,Install srv,Call back,Kick-off,Sizing A,Sizing B", domain.GetData("cut"))
                           Assert.Equal("FAS filer", domain.GetData("pasted"))
+                          Assert.Equal("Select Authoritative Data", domain.GetData("cancelled"))
                           Dim ids As String() = CType(domain.GetData("ids"), String())
                           Dim original As String() = ids(0).Split(","c), copy As String() = ids(1).Split(","c)
                           Assert.Equal(3, copy.Length)
@@ -467,6 +472,7 @@ Public Class PortfolioTreeTests
                           Dim strSaved As String = CStr(domain.GetData("saved"))
                           Assert.Contains("  Beta(Solution)" & vbLf & "   FAS filer(Hardware)" & vbLf, strSaved)
                           Assert.Contains("  Acme(Solution)" & vbLf & "   ONTAP(Software)", strSaved)
+                          Assert.Contains("   Sizing B(DataRootNode)" & vbLf & "  Beta(Solution)", strSaved)
                           Assert.Contains("  Acme(Solution)" & vbLf & "   FAS filer(Hardware)" & vbLf & "   ONTAP(Software)", strSaved)
                       End Sub, "TreeClipboardScenario")
     End Sub

@@ -50,6 +50,9 @@ Public Module PublishJobs
         Return Nothing
     End Function
 
+    ' Selected, when set, once Publish is clicked (while the publish worker runs).
+    Public SelectWhilePublishing As String = Nothing
+
     ' Selects the solution and clicks Publish, answering the dialogs in turn; it waits, with the
     ' message loop running, until the last is answered (the publish worker has finished). Each
     ' dialog's title and text.
@@ -58,6 +61,7 @@ Public Module PublishJobs
         Dim dialogs As New List(Of String)
         Dim answer As New ModalAnswer(answers) With {.Fill = Sub(f) dialogs.Add(f.Text & ": " & MessageText(f))}
         CType(projects.Controls.Find("btnPublish", True)(0), Button).PerformClick()
+        If SelectWhilePublishing IsNot Nothing Then SelectNode(projects, SelectWhilePublishing)
         Dim deadline As DateTime = DateTime.Now.AddSeconds(60)
         While answer.Titles.Count < answers.Length AndAlso DateTime.Now < deadline
             Application.DoEvents()
@@ -88,7 +92,9 @@ Public Class PublishScenario
             RunMainWindow({DialogResult.Yes, DialogResult.OK},
                 Sub(main)
                     Dim projects As Form = OpenPortfolio(main, "Internal")
+                    SelectWhilePublishing = "Customers"
                     Note("publish", Publish(projects, "Data Centre", DialogResult.Yes, DialogResult.OK))
+                    Note("tree", ExchLabels(Tree(projects).Nodes(0)) & "/" & ExchLabels(Tree(projects).Nodes(0).Nodes(1)) & "/" & Tree(projects).SelectedNode.Text)
                     Note("mainEnabled", main.Enabled)
                 End Sub)
         End Using
@@ -201,6 +207,8 @@ Public Class PublishTests
                           Assert.Equal("Publish Solution: The solution will be published to GaldaLor.  Do you want to publish it now?|" &
                                        "Published: The solution was published.", domain.GetData("publish"))
                           Assert.True(CBool(domain.GetData("mainEnabled")))
+                          ' Customers, selected while it ran, stays as it was.
+                          Assert.Equal("Modeling,Customers/Data Centre/Customers", domain.GetData("tree"))
                           Dim saved As String() = CStr(domain.GetData("saved")).Split(","c)
                           Assert.Equal({"True", Environment.UserName}, saved.Skip(1))
                           ' The service got the solution as the program writes it, with its publisher.

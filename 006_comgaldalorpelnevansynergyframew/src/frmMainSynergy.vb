@@ -532,7 +532,7 @@ Public Class frmMainSynergy
                              "as the default Synergy 'My Portfolio'?"
                     ' Answering No still opens the chosen file, but only for this session; the
                     ' default stays unchanged.
-                    If (MsgBox(strMsg, Microsoft.VisualBasic.MsgBoxStyle.Question + Microsoft.VisualBasic.MsgBoxStyle.YesNo + Microsoft.VisualBasic.MsgBoxStyle.Critical, _
+                    If (MsgBox(strMsg, Microsoft.VisualBasic.MsgBoxStyle.Question + Microsoft.VisualBasic.MsgBoxStyle.YesNo, _
                                "Set Default Synergy 'My Portfolio'?") = vbYes) Then
                         ' They asserted that this should be the default from now on.
                         strMyPortfolio = OpenFileDialog1.FileName
@@ -564,8 +564,8 @@ Public Class frmMainSynergy
 
     ''' <summary>
     ''' Shows the chosen path before writing it, then asks separately whether it should become the
-    ''' default. Because ShowMyPortfolio only rebinds Tag while CounterProject is 0, Tag keeps its
-    ''' old path when a portfolio was already open, although the tree is saved to the new file.
+    ''' default. Tag and caption are set here, as ShowMyPortfolio rebinds them only while
+    ''' CounterProject is 0, so a later Save writes the new file even when a portfolio was open.
     ''' </summary>
     Private Sub SavePortfolioAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SavePortfolioAsToolStripMenuItem.Click
         ' The user has selected to save the portfolio under a new name. Prompt them to specify a file.
@@ -584,6 +584,8 @@ Public Class frmMainSynergy
             Dim strMyPortfolio As String = SaveFileDialog1.FileName
 
             ' Open the new Portfolio.
+            frmProjects.Tag = strMyPortfolio
+            frmProjects.Text = "My Portfolio -- " & frmProjects.Tag
             ShowMyPortfolio(strMyPortfolio)
             Me.Refresh()
 
@@ -595,7 +597,7 @@ Public Class frmMainSynergy
                      "as the default Synergy 'My Portfolio'?"
             Dim msgrsp As Microsoft.VisualBasic.MsgBoxResult = MsgBoxResult.No
 
-            msgrsp = MsgBox(strMsg, Microsoft.VisualBasic.MsgBoxStyle.Question + Microsoft.VisualBasic.MsgBoxStyle.YesNo + Microsoft.VisualBasic.MsgBoxStyle.Critical, _
+            msgrsp = MsgBox(strMsg, Microsoft.VisualBasic.MsgBoxStyle.Question + Microsoft.VisualBasic.MsgBoxStyle.YesNo, _
                        "Set Default Synergy 'My Portfolio'?")
             If (msgrsp = MsgBoxResult.Yes) Then
 
@@ -637,7 +639,7 @@ Public Class frmMainSynergy
 
     ''' <summary>
     ''' Creates an empty portfolio file on disk, binds frmProjects to it and offers to make it the
-    ''' default. Tag and caption are set directly, unlike SavePortfolioAs, so the form points at the
+    ''' default. Tag and caption are set directly, as in SavePortfolioAs, so the form points at the
     ''' new file even when a portfolio was already shown. Nothing happens if the save dialog is
     ''' cancelled.
     ''' </summary>
@@ -674,7 +676,7 @@ Public Class frmMainSynergy
                      "as the default Synergy 'My Portfolio'?"
             Dim msgrsp As Microsoft.VisualBasic.MsgBoxResult = MsgBoxResult.No
 
-            msgrsp = MsgBox(strMsg, Microsoft.VisualBasic.MsgBoxStyle.Question + Microsoft.VisualBasic.MsgBoxStyle.YesNo + Microsoft.VisualBasic.MsgBoxStyle.Critical, _
+            msgrsp = MsgBox(strMsg, Microsoft.VisualBasic.MsgBoxStyle.Question + Microsoft.VisualBasic.MsgBoxStyle.YesNo, _
                        "Set Default Synergy 'My Portfolio'?")
             If (msgrsp = MsgBoxResult.Yes) Then
 

@@ -95,9 +95,9 @@ Partial Public Class frmProjects
                     btnSave.Enabled = True
                 End If
 
-                ' The dialog's text boxes are still read after ShowDialog returns, so Close comes
-                ' only after those reads.
-                objFrmAddHardware.Close()
+                ' The dialog's text boxes are still read after ShowDialog returns, so Dispose
+                ' comes only after those reads.
+                objFrmAddHardware.Dispose()
 
             ElseIf MPT Is GetType(MyPortfolioSoftware) Then
 
@@ -116,7 +116,7 @@ Partial Public Class frmProjects
                     tvProjects.SelectedNode.Text = theMyPortfolioDataNode.TextData
                     btnSave.Enabled = True
                 End If
-                objFrmAddSoftware.Close()
+                objFrmAddSoftware.Dispose()
 
             ElseIf MPT Is GetType(MyPortfolioServices) Then
 
@@ -135,7 +135,7 @@ Partial Public Class frmProjects
                     tvProjects.SelectedNode.Text = theMyPortfolioDataNode.TextData
                     btnSave.Enabled = True
                 End If
-                objFrmAddServices.Close()
+                objFrmAddServices.Dispose()
 
             ElseIf MPT Is GetType(MyPortfolioAppointment) Then
 
@@ -232,7 +232,7 @@ Partial Public Class frmProjects
             updateDetails()
         End If
 
-        objFrmAprt.Close()
+        objFrmAprt.Dispose()
 
     End Sub
 
@@ -628,20 +628,14 @@ Partial Public Class frmProjects
         Dim theNewNode As TreeNodeAdv
 
         Dim objFrmAddProj As frmAddProject
-        Dim beginPos As Integer
 
         objFrmAddProj = New frmAddProject
         objFrmAddProj.ShowDialog()
 
         If Len(Trim(objFrmAddProj.tbProjectName.Text)) > 0 Then
 
-            ' TextBox.ToString returns the type name followed by ", Text: " and the text. The
-            ' first colon is found, and taking from two characters past it skips the colon and
-            ' space: for "System.Windows.Forms.TextBox, Text: Acme" the colon is at 35 and Mid
-            ' from 37 gives "Acme".
-            strNewLabel = objFrmAddProj.tbProjectName.ToString
-            beginPos = InStr(strNewLabel, ":")
-            strNewLabel = Trim(Mid(strNewLabel, beginPos + 2))
+            ' The name is the box's whole text, trimmed (its ToString cuts a long text short).
+            strNewLabel = Trim(objFrmAddProj.tbProjectName.Text)
             ' The selected node's data becomes the new folder's parent; the False argument is
             ' passed through as it stands.
             theNewFolder = New MyPortfolioFolder(tvProjects.SelectedNode.Tag, False)
@@ -654,7 +648,7 @@ Partial Public Class frmProjects
             btnSave.Enabled = True
 
         End If
-        objFrmAddProj.Close()
+        objFrmAddProj.Dispose()
     End Sub
 
     ''' <summary>
@@ -694,7 +688,7 @@ Partial Public Class frmProjects
             End If
         End If
 
-        objFrmAddSoln.Close()
+        objFrmAddSoln.Dispose()
     End Sub
 
     ''' <summary>
@@ -708,18 +702,14 @@ Partial Public Class frmProjects
         Dim theNewNode As TreeNodeAdv
 
         Dim objFrmAddHardware As frmAddHardware
-        Dim beginPos As Integer
 
         objFrmAddHardware = New frmAddHardware
         objFrmAddHardware.ShowDialog()
 
         If objFrmAddHardware.tbHardwareName.Text <> objFrmAddHardware.tbOriginalHardwareName.Text Then
 
-            ' The name is taken from TextBox.ToString after its colon, in the same way as in
-            ' handleContextMenuAddProjectFolder.
-            strNewLabel = objFrmAddHardware.tbHardwareName.ToString
-            beginPos = InStr(strNewLabel, ":")
-            strNewLabel = Trim(Mid(strNewLabel, beginPos + 2))
+            ' The name is the box's whole text, trimmed, as in handleContextMenuAddProjectFolder.
+            strNewLabel = Trim(objFrmAddHardware.tbHardwareName.Text)
             ' Label and TextData both receive the name, matching what the double-click edit keeps
             ' in step.
             theNewHardware = New MyPortfolioHardware(tvProjects.SelectedNode.Tag)
@@ -731,7 +721,7 @@ Partial Public Class frmProjects
             btnSave.Enabled = True
 
         End If
-        objFrmAddHardware.Close()
+        objFrmAddHardware.Dispose()
     End Sub
 
     ''' <summary>
@@ -745,16 +735,13 @@ Partial Public Class frmProjects
         Dim theNewNode As TreeNodeAdv
 
         Dim objFrmAddSoftware As frmAddSoftware
-        Dim beginPos As Integer
 
         objFrmAddSoftware = New frmAddSoftware
         objFrmAddSoftware.ShowDialog()
 
         If objFrmAddSoftware.tbSoftwareName.Text <> objFrmAddSoftware.tbOriginalSoftwareName.Text Then
 
-            strNewLabel = objFrmAddSoftware.tbSoftwareName.ToString
-            beginPos = InStr(strNewLabel, ":")
-            strNewLabel = Trim(Mid(strNewLabel, beginPos + 2))
+            strNewLabel = Trim(objFrmAddSoftware.tbSoftwareName.Text)
             ' The selected node's data becomes the parent, and the factory attaches the new node
             ' under the selected tree node.
             theNewSoftware = New MyPortfolioSoftware(tvProjects.SelectedNode.Tag)
@@ -765,7 +752,7 @@ Partial Public Class frmProjects
             updateDetails()
             btnSave.Enabled = True
         End If
-        objFrmAddSoftware.Close()
+        objFrmAddSoftware.Dispose()
     End Sub
 
 

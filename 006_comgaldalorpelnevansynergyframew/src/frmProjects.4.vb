@@ -21,8 +21,6 @@ Partial Public Class frmProjects
 
 		Dim frmAddServices As New frmAddServices
 
-		Dim i As Integer
-
 		Dim newNode As Syncfusion.Windows.Forms.Tools.TreeNodeAdv
 
 		frmAddServices.ShowDialog()
@@ -31,13 +29,8 @@ Partial Public Class frmProjects
 		' A changed service name is taken as the signal to add a service, so closing the dialog
 		' with the name unchanged adds nothing.
 		If frmAddServices.tbServiceName.Text <> frmAddServices.tbOriginalServiceName.Text Then
-			' The name is read from the control's ToString text rather than from Text. The code
-			' keeps what follows the first colon, skipping the colon and one space, then trims it.
-			' For example, a ToString of "TextBox, Text: Backup" puts i on the colon, and Mid from
-			' i + 2 yields "Backup".
-			x = frmAddServices.tbServiceName.ToString
-			i = InStr(x, ":")
-			x = Trim(Mid(x, i + 2))
+			' The name is the box's whole text, trimmed (its ToString cuts a long text short).
+			x = Trim(frmAddServices.tbServiceName.Text)
 			' The new service is built with the selected node's data as its parent. The selected
 			' tree node is also passed to the factory so that the new tree node is created beneath
 			' it.
@@ -68,7 +61,7 @@ Partial Public Class frmProjects
 
 			Dim strNodeDetails As String = CType(IIf(bAddLabel = True, " '" & mpNode.Label & "'", String.Empty), String)
 
-			Dim strChildren As String = CType(IIf(bContainer = True, vbCrLf & "and all of its child folders and objects?", String.Empty), String)
+			Dim strChildren As String = CType(IIf(bContainer = True, vbCrLf & "and all of its child folders and objects", String.Empty), String)
 
 			Dim strMessage As String = String.Format("Are you sure you wish to delete the {0}{1}{2}?", strNodeType, strNodeDetails, strChildren)
 
@@ -210,7 +203,8 @@ Partial Public Class frmProjects
 
 			' On a copy the source data is cloned and given new IDs, with the old solution IDs
 			' recorded and publish values cleared. On a cut the detached data node and its existing
-			' tree node are used as they are. Either way its parent is then set to the target.
+			' tree node are used as they are. Either way its parent is set to the target once the
+			' paste goes ahead.
 			If m_CutCopyNode = 2 Then
 				' copy
 				mpSource = MyPortfolioNodeFactory.Instance.cloneNode(mpSource)
@@ -218,13 +212,13 @@ Partial Public Class frmProjects
 
 				bResult = True
 			End If
-			mpSource.Parent = mpTarget
 
-			' The tree only changes when resolveAuthoritativeDataConflicts returns True for the
-			' target and source. Otherwise the paste ends with nothing added to the tree.
+			' The tree and the data only change when resolveAuthoritativeDataConflicts returns True
+			' for the target and source. Otherwise the paste ends with nothing added to either.
 			If resolveAuthoritativeDataConflicts(mpTarget, mpSource) = True Then
 				Dim mpRefreshSolution As MyPortfolioSolution
 				Dim selParent As Syncfusion.Windows.Forms.Tools.TreeNodeAdv = tvProjects.SelectedNode
+				mpSource.Parent = mpTarget
 				tvProjects.BeginUpdate()
 				ClearBackColor(Nothing)
 

@@ -30,14 +30,8 @@ Partial Public Class frmProjects
         If Len(Add_frmAppointment.tbAppointmentName.Text) > 0 Then
 
             mpa = New MyPortfolioAppointment(tnNew.Tag)
-            ' TextBox.ToString returns the type name followed by ", Text: " and the text. InStr
-            ' finds the first colon (the type name has none), and Mid from that position plus two
-            ' skips the colon and the space. For example, "System.Windows.Forms.TextBox, Text:
-            ' Site visit" puts the colon at 35, and Mid from 37 gives "Site visit".
-            strValue = Add_frmAppointment.tbAppointmentName.ToString
-
-            Dim intPosition As Integer = InStr(strValue, ":")
-            strValue = Trim(Mid(strValue, intPosition + 2))
+            ' The name is the box's whole text, trimmed (its ToString cuts a long text short).
+            strValue = Trim(Add_frmAppointment.tbAppointmentName.Text)
 
             mpa.Label = strValue
             mpa.DateTime = Add_frmAppointment.dtpAppointmentDate.Value
@@ -54,6 +48,7 @@ Partial Public Class frmProjects
             btnSave.Enabled = True
 
         End If
+        Add_frmAppointment.Dispose()
 
     End Sub
     Private Sub mnuAppointmentsDeleteAppointment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAppointmentsDeleteAppointment.Click
@@ -396,9 +391,9 @@ Partial Public Class frmProjects
                 pubData.mpSolution.PublishedDate = pubData.dateOldPublished
             Else
                 'Update tree view and save 'my portfolio'
-                recreateTreeNode(tvProjects.SelectedNode, pubData.mpSolution)
-                ' On success the tree node selected at completion time is rebuilt from the
-                ' solution, and the portfolio is saved to the file held in this form's Tag.
+                recreateTreeNode(findTreeNode(pubData.mpSolution, CType(tvProjects.Nodes(0), Syncfusion.Windows.Forms.Tools.TreeNodeAdv)), pubData.mpSolution)
+                ' On success the published solution's own tree node is rebuilt from it, whatever
+                ' is selected now, and the portfolio is saved to the file held in this form's Tag.
                 saveMyPortfolio(tvProjects, Trim(Me.Tag))
 
                 'Track "published" solutions
@@ -546,6 +541,8 @@ Partial Public Class frmProjects
                                     'Conflict of authoritative data; However, dataRoot may not be in the same solution; symbolic link case.
                                     Dim dlgSelect As New frmSelectAuthoritativeData(mpCurrentNode, mpNewNode)
                                     Dim btnDlgResults As DialogResult = dlgSelect.ShowDialog(Me)
+                                    ' Its choice (ClearNode) is still read after it is disposed.
+                                    dlgSelect.Dispose()
 
                                     If (btnDlgResults = Windows.Forms.DialogResult.Cancel) Then
                                         btnResult = False

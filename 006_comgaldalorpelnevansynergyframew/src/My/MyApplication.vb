@@ -61,8 +61,9 @@ Partial Friend Class MyApplication
         SplashScreen = New frmSplashScreen()
         SplashScreen.Show()
 
-        ' Returning True lets the base start-up sequence continue on to create the main form.
-        Return True
+        ' The base steps (the visual styles set in the constructor) run last; their True lets the
+        ' start-up sequence continue on to create the main form.
+        Return MyBase.OnInitialize(commandLineArgs)
     End Function
 
     ''' <summary>
