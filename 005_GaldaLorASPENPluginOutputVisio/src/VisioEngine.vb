@@ -248,11 +248,11 @@ Public Module VisioEngine
         '   Tip: Do not forget to increment a copy of DesiredPathFile if you 
         '   want to save each page in a separate file <--this auto-numbers the files
         Try
-            ' If SaveAs fails, the user sees a message and the method still carries on, so vizApp
-            ' is cleared and Explorer opens the folder whether or not the file was written.
+            ' If SaveAs fails, the error goes on to RunVisioOutput's handler in place of the
+            ' completion message, and Explorer is not opened.
             docObj.SaveAs(DesiredPathFile)
-        Catch ex As Exception ' the exception is not really handled here
-            MsgBox("Another instance of visio is open with the same filename.")
+        Catch ex As Exception
+            Throw New Exception("Cannot save the Visio drawing " & DesiredPathFile & "." & vbLf & ex.Message)
         End Try
 
         'Set our objects to nothing.
@@ -263,10 +263,10 @@ Public Module VisioEngine
     End Sub
 
     ''' <summary>
-    ''' For every row in the PageDimensions table whose PageScale equals Scale, the method sets 0.2
-    ''' inch print margins and copies that row's drawing scale, height, width and page scale into
-    ''' the page sheet. A Nothing page returns at once, and an error on any row goes to HandleEx
-    ''' without stopping the loop.
+    ''' The PageDimensions table holds the 0.5, 0.75 and 1 in scales. For every row whose PageScale
+    ''' equals Scale, the method sets 0.2 inch print margins and copies that row's drawing scale,
+    ''' height, width and page scale into the page sheet. A Nothing page returns at once, and an
+    ''' error on any row goes to HandleEx without stopping the loop.
     ''' </summary>
     Public Sub SetPageSize(ByRef myPage As Visio.Page, ByVal US_Version As Boolean, ByVal Scale As String)
         Dim ds As New VisioDBDataSet.PageDimensionsDataTable
@@ -275,6 +275,10 @@ Public Module VisioEngine
 
         'Set the Height and Width
         If myPage Is Nothing Then Exit Sub
+        ' The scales the views draw at (change_scale_to_*), each 1 ft to the drawing unit.
+        ds.AddPageDimensionsRow("0.5 in", "1 ft", "17 ft", "22 ft")
+        ds.AddPageDimensionsRow("0.75 in", "1 ft", "11 ft 4 in", "14 ft 8 in")
+        ds.AddPageDimensionsRow("1 in", "1 ft", "8 ft 6 in", "11 ft")
         inntmp = 0
         For Each dr In ds
             inntmp += 1

@@ -167,8 +167,8 @@ Module Visio_LogicalView
             ' layout the volumes
             h = 0
             topy = 0
-            ' Space is measured from the aggregate's start_y until a volume has been split
-            ' across sub-containers. After that it becomes 192, a full page.
+            ' Space is measured from the aggregate's start_y until a sub-container is closed.
+            ' After that it becomes 192, a full page.
             vol_start_y = Me.start_y
             For Each volumeRow As FilerDataSet.FlexVolRow In Volumes
 
@@ -201,14 +201,21 @@ Module Visio_LogicalView
                     If lRows.Length = 0 AndAlso vol_start_y - nextRow_start_y - h2 <= 26 Then
 
                         ' An empty volume that doesn't fit closes the current sub-container
-                        ' and starts a new one at grid row 0, column 0.
-                        aggrSubContain.Height = nextRow_start_y - h2
-                        aggSubContainerList.Add(aggrSubContain)
+                        ' and starts a new one at grid row 0, column 0, on a fresh page. The
+                        ' closed one holds the grid rows above next_row, and next_row itself
+                        ' when volumes already sit in it.
+                        aggrSubContain.Height = nextRow_start_y + If(row > 0, heights(next_row) + 2 + 1, 0) + 3
+                        If aggrSubContain.volList.Count > 0 Then
+                            aggSubContainerList.Add(aggrSubContain)
+                        End If
 
                         next_row = 0
                         row = 0
                         col = 0
+                        Array.Clear(heights, 0, heights.Length)
                         heights(next_row) = h2
+                        nextRow_start_y = 0
+                        vol_start_y = 192
                         aggrSubContain = New AggrSubContainer()
                     End If
 
@@ -242,10 +249,9 @@ Module Visio_LogicalView
                         h = getVolHeight(lRows.Length - lun_cnt)
                         If h > topy Then
                             h = topy
-                            ' LUNs that fit in the clipped height, converted to Integer by
-                            ' rounding to nearest. For example, topy 14.9 gives (14.9 - 0.9) /
-                            ' 2.8 = 5.
-                            vol_luns = (h - 0.5 - 0.4) / 2.8
+                            ' LUNs that fit in the clipped height, rounded down. For example,
+                            ' topy 14.9 gives (14.9 - 0.9) / 2.8 = 5, and topy 16 gives 5 too.
+                            vol_luns = Int((h - 0.5 - 0.4) / 2.8)
                         Else
                             vol_luns = lRows.Length - lun_cnt
                         End If
@@ -288,7 +294,7 @@ Module Visio_LogicalView
                         row = 0   ' starting new one
                         next_row = 0
                         col = 0  ' starting 1st volume of this row
-                        heights(next_row) = 0
+                        Array.Clear(heights, 0, heights.Length)
                         ' A fresh sub-container is assumed to start at 192, leaving 192 - 26 =
                         ' 166 for LUN pieces.
                         topy = 192 - 26
@@ -303,7 +309,7 @@ Module Visio_LogicalView
                             h = getVolHeight(lRows.Length - lun_cnt)
                             If h > topy Then
                                 h = topy
-                                vol_luns = (h - 0.5 - 0.4) / 2.8
+                                vol_luns = Int((h - 0.5 - 0.4) / 2.8)
                             Else
                                 vol_luns = lRows.Length - lun_cnt
                             End If
@@ -375,22 +381,22 @@ Module Visio_LogicalView
         End Sub
 
         ''' <summary>
-        ''' Absolute difference of x1 and x2, so the order in which the two are set does not
+        ''' Absolute difference of y1 and y2, so the order in which the two are set does not
         ''' matter.
         ''' </summary>
         ReadOnly Property Height() As Double
             Get
-                Dim h As Double = x2 - x1
+                Dim h As Double = y2 - y1
                 If h < 0 Then h = -h
                 Return h
             End Get
         End Property
         ''' <summary>
-        ''' Absolute difference of y1 and y2.
+        ''' Absolute difference of x1 and x2.
         ''' </summary>
         ReadOnly Property Width() As Double
             Get
-                Dim w = y2 - y1
+                Dim w = x2 - x1
                 If w < 0 Then
                     w = -w
                 End If
@@ -1074,12 +1080,12 @@ Module Visio_LogicalView
                 result = sorter.Compare(x.Name, y.Name)
             End If
             ' force Root to go first
-            If x.RootVolume Then
+            If x.RootVolume AndAlso Not y.RootVolume Then
 
                 ' The root test runs last and overrides the count and name result.
                 result = -999
             End If
-            If y.RootVolume Then
+            If y.RootVolume AndAlso Not x.RootVolume Then
                 result = 999
             End If
             Return result

@@ -113,8 +113,8 @@ Module Visio_RearView_V2
             End If
 
             ' Must run before any drawing, because it sets the head, shelf and loop-table
-            ' coordinates that both draw routines read.
-            SetScale(0.75)
+            ' coordinates that both draw routines read; its scale is the one chosen above.
+            SetScale(If(LoopCount > 4, 0.75, 1))
             ' The primary is drawn first; the partner is drawn at head2_x and, in a single
             ' enclosure, reuses the chassis the primary registered.
             visoutput_filers_rear(drSS.PrimaryFilerID)
@@ -136,7 +136,7 @@ Module Visio_RearView_V2
 
         Dim myShape As Visio.Shape
         Dim mynewShape As Visio.Shape
-        Dim shelfmaster As String = "DS14 mk2 FC empty rear"
+        Dim shelfmaster As String = "DS14mk2 FC empty rear"
         
         Select Case ShelfType
             Case "DS14 mk2 FC"
@@ -356,11 +356,15 @@ Module Visio_RearView_V2
         ' crossing over: module A to the B-side shape and module B to the A-side shape.
         If (Not (portout Is Nothing)) AndAlso (Not (portstwo Is Nothing)) Then
             If isShelfLastInStack(myDiskShelf.DiskShelfID) Then
+                ' The cables in may have left card shapes in these; the cables out start from the
+                ' controllers again.
+                ControllerShapes.TryGetValue(ControllerAName, diskshelfa)
+                If ControllerBName IsNot Nothing Then ControllerShapes.TryGetValue(ControllerBName, diskshelfb)
                 If Controlleroutslot = 0 Then
                     DrawFCLine(modulea, "Connections.LoopOut", diskshelfb, "Connections.Port_" & portout, "RGB(51,102,255)")
                 Else
                     Dim portouth As String = portout.Substring(1, 1)
-                    PCICardShapes.TryGetValue(ControllerBName & ":" & CStr(Controllertwoslot), diskshelfb)
+                    PCICardShapes.TryGetValue(ControllerBName & ":" & CStr(Controlleroutslot), diskshelfb)
                     DrawFCLine(modulea, "Connections.LoopOut", diskshelfb, "Connections.Port_" & portouth, "RGB(51,102,255)")
                 End If
                 If Not (diskshelfb Is Nothing) Then
@@ -368,7 +372,7 @@ Module Visio_RearView_V2
                         DrawFCLine(moduleb, "Connections.LoopOut", diskshelfa, "Connections.Port_" & portstwo, "RGB(51,102,255)")
                     Else
                         Dim portouth As String = portstwo.Substring(1, 1)
-                        PCICardShapes.TryGetValue(ControllerAName & ":" & CStr(Controlleroutslot), diskshelfa)
+                        PCICardShapes.TryGetValue(ControllerAName & ":" & CStr(Controllertwoslot), diskshelfa)
                         DrawFCLine(moduleb, "Connections.LoopOut", diskshelfa, "Connections.Port_" & portouth, "RGB(51,102,255)")
                     End If
                 End If
