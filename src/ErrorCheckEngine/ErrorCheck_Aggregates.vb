@@ -27,9 +27,8 @@ Module ErrorCheck_Aggregates
 
         For Each aggrRow In FilerDS.Aggregate
             strHostname = GetHostnamebyFilerID(CStr(aggrRow.FilerID))
-            ' Despite its name, strName holds the numeric AggregateID. CStr turns it into the row
-            ' key when a finding is added.
-            Dim strName As Long = aggrRow.AggregateID
+            ' CStr turns the numeric AggregateID into the row key when a finding is added.
+            Dim aggrID As Long = aggrRow.AggregateID
             Dim strObjectName As String = aggrRow.Name
             strErrObjType = "Aggregate"
 
@@ -62,18 +61,18 @@ Module ErrorCheck_Aggregates
             ' If slightly full, throw a Warning, if full throw an Error.
             If aggrPercentFree > 1.0 Then
                 strDescription = "Aggregate " & aggrRow.Name & " 100+% full."
-                Call ErrDS.List.AddListRow(CStr(strName), strDescription, strHostname, strErrObjType, strObjectName, "Error")
+                Call ErrDS.List.AddListRow(CStr(aggrID), strDescription, strHostname, strErrObjType, strObjectName, "Error")
             ElseIf aggrPercentFree > warningPercentFree Then
                 ' The text shows the threshold as a percentage, for example "85+% full." for a
                 ' setting of 85.
                 strDescription = "Aggregate " & aggrRow.Name & " " & CStr(warningPercentFree * 100 & "+% full.")
-                Call ErrDS.List.AddListRow(CStr(strName), strDescription, strHostname, strErrObjType, strObjectName, "Warning")
+                Call ErrDS.List.AddListRow(CStr(aggrID), strDescription, strHostname, strErrObjType, strObjectName, "Warning")
             End If
 
             ' Check to ensure Aggregates have a disk type
             If aggrRow.DiskType = "" Then
                 strDescription = "Aggregate " & aggrRow.Name & " does not have a disk type defined."
-                Call ErrDS.List.AddListRow(CStr(strName), strDescription, strHostname, strErrObjType, strObjectName, "Error")
+                Call ErrDS.List.AddListRow(CStr(aggrID), strDescription, strHostname, strErrObjType, strObjectName, "Error")
             End If
         Next
     End Sub
