@@ -20,8 +20,8 @@ Module ErrorCheck_Aggregates
         Dim ErrWarn As New ASPEN_ErrWarn
         Dim aggrSize As Long
         Dim aggrUsedSpace As Long
-        Dim aggrPercentFree As Double
-        Dim warningPercentFree As Double      'Pulled out of the Config table
+        Dim aggrPercentUsed As Double
+        Dim warningPercentUsed As Double      'Pulled out of the Config table
 
         ErrWarn.ObjectType = NodeType.Aggregate
 
@@ -44,28 +44,28 @@ Module ErrorCheck_Aggregates
             aggrUsedSpace = GetAggrUsedSpace(aggrRow.AggregateID)
 
             ' Usable size is computed in MB, with SnapReserve turned from a percentage into a
-            ' fraction. Despite its name, aggrPercentFree holds the used fraction: 900 used of
+            ' fraction. aggrPercentUsed holds the used fraction: 900 used of
             ' 1000 MB gives 0.9. A size of 0 or less gives a ratio of 0, which avoids the division
             ' and means that aggregate never gets a capacity finding.
             If aggrSize > 0 Then
-                aggrPercentFree = CDbl(aggrUsedSpace / aggrSize)
+                aggrPercentUsed = CDbl(aggrUsedSpace / aggrSize)
             Else
-                aggrPercentFree = 0
+                aggrPercentUsed = 0
             End If
 
             ' The setting is a percentage: 85 becomes 0.85. With that setting, 900 of 1000 MB
             ' (0.9) raises the Warning and 1010 MB (1.01) takes the Error branch instead. The
             ' setting is read again for every aggregate.
-            warningPercentFree = CDbl(getApplicationSetting("WarningAggregateCapacity")) / 100
+            warningPercentUsed = CDbl(getApplicationSetting("WarningAggregateCapacity")) / 100
 
             ' If slightly full, throw a Warning, if full throw an Error.
-            If aggrPercentFree > 1.0 Then
+            If aggrPercentUsed > 1.0 Then
                 strDescription = "Aggregate " & aggrRow.Name & " 100+% full."
                 Call ErrDS.List.AddListRow(CStr(aggrID), strDescription, strHostname, strErrObjType, strObjectName, "Error")
-            ElseIf aggrPercentFree > warningPercentFree Then
+            ElseIf aggrPercentUsed > warningPercentUsed Then
                 ' The text shows the threshold as a percentage, for example "85+% full." for a
                 ' setting of 85.
-                strDescription = "Aggregate " & aggrRow.Name & " " & CStr(warningPercentFree * 100 & "+% full.")
+                strDescription = "Aggregate " & aggrRow.Name & " " & CStr(warningPercentUsed * 100 & "+% full.")
                 Call ErrDS.List.AddListRow(CStr(aggrID), strDescription, strHostname, strErrObjType, strObjectName, "Warning")
             End If
 
