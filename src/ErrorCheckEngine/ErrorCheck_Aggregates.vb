@@ -48,7 +48,7 @@ Module ErrorCheck_Aggregates
             ' 1000 MB gives 0.9. A size of 0 or less gives a ratio of 0, which avoids the division
             ' and means that aggregate never gets a capacity finding.
             If aggrSize > 0 Then
-                aggrPercentUsed = CDbl(aggrUsedSpace / aggrSize)
+                aggrPercentUsed = aggrUsedSpace / aggrSize
             Else
                 aggrPercentUsed = 0
             End If
@@ -65,7 +65,7 @@ Module ErrorCheck_Aggregates
             ElseIf aggrPercentUsed > warningPercentUsed Then
                 ' The text shows the threshold as a percentage, for example "85+% full." for a
                 ' setting of 85.
-                strDescription = "Aggregate " & aggrRow.Name & " " & CStr(warningPercentUsed * 100 & "+% full.")
+                strDescription = "Aggregate " & aggrRow.Name & " " & warningPercentUsed * 100 & "+% full."
                 Call ErrDS.List.AddListRow(CStr(aggrID), strDescription, strHostname, strErrObjType, strObjectName, "Warning")
             End If
 
