@@ -21,14 +21,14 @@ Module CLI_OSSV
 
         Dim command As String = ""
         Dim filename As String = ""
-        Dim DestSource As String
+        Dim destHostname As String
 
         ' Each OSSV row becomes one snapvault start line, filed under the destination filer's
         ' hostname, e.g. destination host d1 gives d1_cmds.txt.
         For Each ossvRow As FilerDataSet.OSSVRow In FilerDS.OSSV
             
-            DestSource = DBHelper.GetHostnamebyFilerID(ossvRow.DestFilerID)
-            filename = DestSource + "_cmds.txt"
+            destHostname = DBHelper.GetHostnamebyFilerID(ossvRow.DestFilerID)
+            filename = destHostname + "_cmds.txt"
 
             command = "snapvault start -S " + ossvRow.expSrcPath + " " + ossvRow.expDestPath
 
