@@ -26,13 +26,13 @@ Module CLI_SnapMirror
 
         Dim destHostName As String
         Dim output As String = ""
-        Dim filer As String = ""
+        Dim file As String = ""
 
 
         For Each TempSnapMirrorRow As FilerDataSet.SnapMirrorRow In FilerDS.SnapMirror
 
             destHostName = DBHelper.GetHostnamebyFilerID(TempSnapMirrorRow.DestFilerID)
-            filer = destHostName & CLI_Output_Engine.FileExtSnapMirrorConf
+            file = destHostName & CLI_Output_Engine.FileExtSnapMirrorConf
 
             output = DBHelper.GetHostnamebyFilerID(TempSnapMirrorRow.SrcFilerID) & ":"
             ' A negative SrcQtreeID marks a volume-level source, written as the bare volume name.
@@ -66,7 +66,7 @@ Module CLI_SnapMirror
                 output = output & TempSnapMirrorRow.expSchedule
             End If
 
-            CLI_Output_Engine.print_to_file(filer, output)
+            CLI_Output_Engine.print_to_file(file, output)
         Next
 
     End Sub
