@@ -106,7 +106,7 @@ Module CLI_LUNs
                 If lunRow.QtreeID >= 0 Then LUN_Path = LUN_Path + FilerDS.Qtree.FindByQtreeID(lunRow.QtreeID).Name + "\"
                 LUN_Path = LUN_Path + lunRow.Name
 
-                command = "sdcli disk create -p " + LUN_Path + " -d " + CStr(lunRow.MountPoint) + " -z " + CStr(lunRow.expSizeMB)
+                command = "sdcli disk create -p " + LUN_Path + " -d " + lunRow.MountPoint + " -z " + CStr(lunRow.expSizeMB)
 
                 If lunRow.PresetValue = "SDW" AndAlso lunRow.MappedTo <> "" Then
 
