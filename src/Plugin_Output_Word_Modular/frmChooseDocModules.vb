@@ -90,15 +90,15 @@ Public Class frmChooseDocModules
         For Each strFile As String In DocList
             ' The file name is the text after the last backslash (or the system's separator), and the
             ' node text is the part before its first dot, so "Intro.v2.doc" shows as "Intro".
-            Dim strSplitFile1() As String = strFile.Split("\"c, IO.Path.DirectorySeparatorChar)
-            Dim strFileName1 As String = strSplitFile1(strSplitFile1.Length - 1)
-            Dim SplitFile() As String = strFileName1.Split("."c)
+            Dim strSplitFile() As String = strFile.Split("\"c, IO.Path.DirectorySeparatorChar)
+            Dim strFileName As String = strSplitFile(strSplitFile.Length - 1)
+            Dim SplitFile() As String = strFileName.Split("."c)
             Dim ConvertedName() As String = SplitFile(0).Split("_"c)
 
             ' Only the immediate folder name is used, so files in DocumentModules\A\Intro and
             ' DocumentModules\B\Intro share one "Intro" group, and files directly in
             ' DocumentModules go under a "DocumentModules" group.
-            Dim ParentDirectory = strSplitFile1(strSplitFile1.Length - 2)
+            Dim ParentDirectory = strSplitFile(strSplitFile.Length - 2)
 
             Dim nodeParentDirectory As TreeNodeAdv = FindTreeNode(ParentDirectory, DocType.Directory, Me.TreeViewAdv1.Root)
             If nodeParentDirectory Is Nothing Then
@@ -143,20 +143,20 @@ Public Class frmChooseDocModules
 
         If myNode.HasChildren Then
             For Each tn As TreeNodeAdv In myNode.Nodes
-                Dim tn_1 As TreeNodeAdv = FindTreeNode(SearchText, SearchNodeType, tn)
-                If tn_1 Is Nothing Then
+                Dim foundNode As TreeNodeAdv = FindTreeNode(SearchText, SearchNodeType, tn)
+                If foundNode Is Nothing Then
                 Else
-                    Return tn_1
+                    Return foundNode
                 End If
             Next
         End If
 
         If Not myNode.NextNode Is Nothing Then
-            Dim tn_1 As TreeNodeAdv = FindTreeNode(SearchText, SearchNodeType, myNode.NextNode)
-            If tn_1 Is Nothing Then
+            Dim foundNode As TreeNodeAdv = FindTreeNode(SearchText, SearchNodeType, myNode.NextNode)
+            If foundNode Is Nothing Then
 
             Else
-                Return tn_1
+                Return foundNode
             End If
         End If
 
@@ -217,14 +217,14 @@ Public Class frmChooseDocModules
             Exit Sub
         End If
 
-        Dim New1 As New TreeNodeAdv
-        New1.Text = tn1.Text
-        New1.Tag = tn1.Tag
+        Dim newNode As New TreeNodeAdv
+        newNode.Text = tn1.Text
+        newNode.Tag = tn1.Tag
 
-        New1.ShowCheckBox = False
+        newNode.ShowCheckBox = False
         tn1.Enabled = False
 
-        Me.TreeViewAdv2.Nodes.Add(New1)
+        Me.TreeViewAdv2.Nodes.Add(newNode)
     End Sub
 
     ''' <summary>
