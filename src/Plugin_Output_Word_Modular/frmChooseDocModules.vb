@@ -24,16 +24,16 @@ Public Class frmChooseDocModules
         ''' to be made, not the folder path.
         ''' </summary>
         Dim Doc As String 'The full path to the Filename
-        Dim ReadOnly1 As Boolean 'Indicates if this doc is ReadOnly
+        Dim IsReadOnly As Boolean 'Indicates if this doc is ReadOnly
         ''' <summary>
         ''' Every construction in this class omits it, so it stays -1.
         ''' </summary>
         Dim Ordinal As Long
 
-        Public Sub New(ByVal Filename As String, ByVal Type As DocType, Optional ByVal ReadOnly1 As Boolean = False, Optional ByVal Ordinal As Long = -1)
+        Public Sub New(ByVal Filename As String, ByVal Type As DocType, Optional ByVal IsReadOnly As Boolean = False, Optional ByVal Ordinal As Long = -1)
             Me.Doc = Filename
             Me.Type = Type
-            Me.ReadOnly1 = ReadOnly1
+            Me.IsReadOnly = IsReadOnly
             Me.Ordinal = Ordinal
         End Sub
     End Structure
