@@ -108,9 +108,7 @@ Public Class IniFile
             ' Passing Nothing for both key and default makes GetPrivateProfileString return
             ' every key name of the section as a null-separated list instead of a single
             ' value.
-            Dim strNothing1 As String = Nothing
-            Dim strNothing2 As String = Nothing
-            nChars = GetPrivateProfileString(strSection, strNothing1, strNothing2, lpBuffer, nBufSize, strFilename)
+            nChars = GetPrivateProfileString(strSection, Nothing, Nothing, lpBuffer, nBufSize, strFilename)
             ' An unknown section yields zero characters, so Nothing is returned, just as in
             ' GetSectionNames.
             If (nChars > 0) Then
