@@ -85,34 +85,34 @@ Public Class MenuUtil
 
             ' Copy over the events as well.
             ' Get the source Events collection.
-            Dim pi1 As System.Reflection.PropertyInfo = _
+            Dim piSourceEvents As System.Reflection.PropertyInfo = _
                 tsSource.GetType().GetProperty("Events", _
                     Reflection.BindingFlags.Instance Or _
                     Reflection.BindingFlags.NonPublic)
             ' A ToolStripItem keeps its handlers in the non-public Events list rather than in
             ' public fields, so reflection is used to reach that list on both items.
-            Dim pi2 As System.Reflection.PropertyInfo = _
+            Dim piDestEvents As System.Reflection.PropertyInfo = _
                 tsDest.GetType().GetProperty("Events", _
                     Reflection.BindingFlags.Instance Or _
                     Reflection.BindingFlags.NonPublic)
 
             ' Copy the object.
-            If Not pi1 Is Nothing And Not pi2 Is Nothing Then
+            If Not piSourceEvents Is Nothing And Not piDestEvents Is Nothing Then
                 ' If either property is missing or holds something other than an
                 ' EventHandlerList, the clone is still built but has no handlers.
-                Dim o1 As Object = pi1.GetValue(tsSource, Nothing)
-                Dim o2 As Object = pi2.GetValue(tsDest, Nothing)
+                Dim objSourceEvents As Object = piSourceEvents.GetValue(tsSource, Nothing)
+                Dim objDestEvents As Object = piDestEvents.GetValue(tsDest, Nothing)
 
                 ' Add the handlers from tsSource.
-                If TypeOf (o1) Is System.ComponentModel.EventHandlerList _
-                    And TypeOf (o2) Is System.ComponentModel.EventHandlerList Then
+                If TypeOf (objSourceEvents) Is System.ComponentModel.EventHandlerList _
+                    And TypeOf (objDestEvents) Is System.ComponentModel.EventHandlerList Then
                     ' AddHandlers combines each source delegate into the new item's list under
                     ' the same event key, so Click and the other events of the clone call the
                     ' same methods as the original, with the clone as sender.
                     Dim eventSource As System.ComponentModel.EventHandlerList = _
-                        DirectCast(o1, System.ComponentModel.EventHandlerList)
+                        DirectCast(objSourceEvents, System.ComponentModel.EventHandlerList)
                     Dim eventDest As System.ComponentModel.EventHandlerList = _
-                        DirectCast(o2, System.ComponentModel.EventHandlerList)
+                        DirectCast(objDestEvents, System.ComponentModel.EventHandlerList)
 
                     ' Copy the EventHandlerList.
                     eventDest.AddHandlers(eventSource)
