@@ -5,17 +5,17 @@ Public Module modAppUtil
 
     Public Function getApplicationDirectory() As String
         Dim ass As Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly
-        Dim locUrl As String = ass.Location.ToString
+        Dim strPath As String = ass.Location.ToString
         Dim nLastIndex As Integer
 
         ' Example: an entry assembly at C:\Tools\app.exe gives C:\Tools (/opt/app/app.exe gives
         ' /opt/app); a path with no separator, or with one only at index 0, comes back unchanged.
-        nLastIndex = locUrl.LastIndexOf(IO.Path.DirectorySeparatorChar)
+        nLastIndex = strPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
         If (nLastIndex > 0) Then
-            locUrl = locUrl.Substring(0, nLastIndex)
+            strPath = strPath.Substring(0, nLastIndex)
         End If
 
-        Return locUrl
+        Return strPath
     End Function
 
     Public Function getApplicationSetting(ByVal strKey As String) As String
