@@ -5,7 +5,7 @@ Public Module modAppUtil
 
     Public Function getApplicationDirectory() As String
         Dim ass As Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly
-        Dim strPath As String = ass.Location.ToString
+        Dim strPath As String = ass.Location
         Dim nLastIndex As Integer
 
         ' Example: an entry assembly at C:\Tools\app.exe gives C:\Tools (/opt/app/app.exe gives
