@@ -248,28 +248,28 @@ Public MustInherit Class SynergyPlugin
 #Region "INI settings"
 
     Public Function getProfileString(ByVal strKey As String, ByVal strDefault As String) As String
-        Return myOwner.getProfileString(CType(Me, ISynergyPlugin), strKey, strDefault)
+        Return myOwner.getProfileString(Me, strKey, strDefault)
     End Function
 
     Public Function getProfileInteger(ByVal strKey As String, ByVal nDefault As Integer) As Integer
-        Return myOwner.getProfileInteger(CType(Me, ISynergyPlugin), strKey, nDefault)
+        Return myOwner.getProfileInteger(Me, strKey, nDefault)
     End Function
 
     Public Function getProfileBoolean(ByVal strKey As String, ByVal bDefault As Boolean) As Boolean
-        Return myOwner.getProfileBoolean(CType(Me, ISynergyPlugin), strKey, bDefault)
+        Return myOwner.getProfileBoolean(Me, strKey, bDefault)
     End Function
 
     Public Function writeProfileString(ByVal strKey As String, ByVal strValue As String) As Boolean
-        Return myOwner.writeProfileString(CType(Me, ISynergyPlugin), strKey, strValue)
+        Return myOwner.writeProfileString(Me, strKey, strValue)
     End Function
 
 
     Public Function clearProfileKey(ByVal strKey As String) As Boolean
-        Return myOwner.writeProfileString(CType(Me, ISynergyPlugin), strKey, Nothing)
+        Return myOwner.writeProfileString(Me, strKey, Nothing)
     End Function
 
     Public Function clearProfile() As Boolean
-        Return myOwner.writeProfileString(CType(Me, ISynergyPlugin), Nothing, Nothing)
+        Return myOwner.writeProfileString(Me, Nothing, Nothing)
     End Function
 
     ' Framework INI file
