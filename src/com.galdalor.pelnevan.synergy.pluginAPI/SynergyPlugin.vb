@@ -128,10 +128,10 @@ Public MustInherit Class SynergyPlugin
 
                     If Not spfForm Is Nothing Then
                         nFormCount += 1
-                        Dim strTmp As String = "{0} v{1}"
-                        If Not isPluginSingleInstance() Then strTmp &= " ({2:N0})"
-                        If Not strSuffix Is Nothing Then strTmp &= strSuffix
-                        spfForm.Text = String.Format(strTmp, getPluginName, getPluginVersion(), nFormCount)
+                        Dim strTitleFormat As String = "{0} v{1}"
+                        If Not isPluginSingleInstance() Then strTitleFormat &= " ({2:N0})"
+                        If Not strSuffix Is Nothing Then strTitleFormat &= strSuffix
+                        spfForm.Text = String.Format(strTitleFormat, getPluginName, getPluginVersion(), nFormCount)
                         myOwner.showForm(spfForm)
                     End If
                 End If
