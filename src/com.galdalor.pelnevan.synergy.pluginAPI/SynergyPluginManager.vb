@@ -166,12 +166,12 @@ Public Class SynergyPluginManager
 
     Private Sub loadPlugins(ByVal file As FileInfo)
 
-        Dim ant As System.Reflection.Assembly = Assembly.LoadFrom(file.FullName)
+        Dim asmPlugin As System.Reflection.Assembly = Assembly.LoadFrom(file.FullName)
 
-        If Not ant Is Nothing Then
-            For Each typ As System.Type In ant.GetTypes()
+        If Not asmPlugin Is Nothing Then
+            For Each typ As System.Type In asmPlugin.GetTypes()
                 If Not typ.GetInterface(GetType(ISynergyPlugin).FullName) Is Nothing AndAlso Not typ.IsAbstract Then
-                    Dim objPlugin As Object = ant.CreateInstance(typ.FullName, False)
+                    Dim objPlugin As Object = asmPlugin.CreateInstance(typ.FullName, False)
                     If TypeOf (objPlugin) Is ISynergyPlugin Then
                         Dim ispPlugin As ISynergyPlugin = CType(objPlugin, ISynergyPlugin)
                         Dim strPluginId As String = ispPlugin.getPluginId()
