@@ -99,7 +99,7 @@ Public Class SynergyPluginManager
             Dim nSelectedPlugin As Integer = 0
             For Each ispPlugin As ISynergyPlugin In cpmMan.getPlugins()
                 If ispPlugin.canHandleMyPortfolioData(mpSource) Then
-                    Dim nAddIndex As Object = alPlugins.Add(ispPlugin)
+                    Dim nAddIndex As Integer = alPlugins.Add(ispPlugin)
                     If mpSource.Specifications.PluginID = ispPlugin.getPluginId() Then
                         nSelectedPlugin = nAddIndex
                         Exit For
