@@ -47,7 +47,7 @@ Public Class SynergyPluginManager
 
     Public Function getPlugins() As ISynergyPlugin()
 
-        Dim arTmpArray() As ISynergyPlugin = CType(arrPlugins.ToArray(GetType(ISynergyPlugin)), ISynergyPlugin())
+        Dim arSorted() As ISynergyPlugin = CType(arrPlugins.ToArray(GetType(ISynergyPlugin)), ISynergyPlugin())
 
         ' alphabetize by display name (order then asc on ties)
 
@@ -58,19 +58,19 @@ Public Class SynergyPluginManager
         Dim iOrd2 As Integer
         Dim iOrdCur As Integer
 
-        For i1 = 0 To arTmpArray.Length - 2
+        For i1 = 0 To arSorted.Length - 2
             iOrd1 = i1
             ' assume i1 is the lowest order
-            iOrd2 = arTmpArray(iOrd1).getMenuItemOrder()
-            For i2 = i1 + 1 To arTmpArray.Length - 1
-                iOrdCur = arTmpArray(i2).getMenuItemOrder()
+            iOrd2 = arSorted(iOrd1).getMenuItemOrder()
+            For i2 = i1 + 1 To arSorted.Length - 1
+                iOrdCur = arSorted(i2).getMenuItemOrder()
                 If iOrdCur < iOrd2 Then
                     ' i2 is lower order, so assign that to iOrd1/iOrd2
                     iOrd1 = i2
                     iOrd2 = iOrdCur
                 ElseIf iOrdCur = iOrd2 Then
                     ' i2 is equal order, check alphabetical value
-                    If arTmpArray(i2).getMenuItemText() < arTmpArray(iOrd1).getMenuItemText() Then
+                    If arSorted(i2).getMenuItemText() < arSorted(iOrd1).getMenuItemText() Then
                         iOrd1 = i2
                         iOrd2 = iOrdCur
                     End If
@@ -78,14 +78,14 @@ Public Class SynergyPluginManager
             Next
             ' check for swap
             If iOrd1 <> i1 Then
-                Dim ispTmp As ISynergyPlugin = arTmpArray(i1)
-                arTmpArray(i1) = arTmpArray(iOrd1)
-                arTmpArray(iOrd1) = ispTmp
+                Dim ispTmp As ISynergyPlugin = arSorted(i1)
+                arSorted(i1) = arSorted(iOrd1)
+                arSorted(iOrd1) = ispTmp
             End If
 
         Next
 
-        Return arTmpArray
+        Return arSorted
 
     End Function
 
