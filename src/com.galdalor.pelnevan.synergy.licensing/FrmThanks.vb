@@ -1,7 +1,5 @@
-Imports com.galdalor.core.license.common
 Imports System.Diagnostics
 Imports System.Windows.Forms
-Imports com.galdalor.pelnevan.synergy.infra
 Imports System.ComponentModel
 Imports Microsoft.VisualBasic
 Imports System.Security.Cryptography
