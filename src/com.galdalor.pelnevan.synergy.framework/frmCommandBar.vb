@@ -10,7 +10,7 @@ Imports ICreate.Controls
 Public Class frmCommandBar
 
     Public Sub New()
-        MyBase.New(CType(Nothing, SynergyPlugin), CType(Nothing, MyPortfolioDataRootNode))
+        MyBase.New(Nothing, Nothing)
     End Sub
 
     ''' <summary>

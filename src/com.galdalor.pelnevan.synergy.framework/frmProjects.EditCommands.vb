@@ -240,7 +240,7 @@ Partial Public Class frmProjects
 					' The solution's tree node is located by searching from the root node and then
 					' rebuilt through recreateTreeNode, so its display reflects the pasted
 					' content.
-					tnText = findTreeNode(mpRefreshSolution, CType(tvProjects.Nodes(0), Syncfusion.Windows.Forms.Tools.TreeNodeAdv))
+					tnText = findTreeNode(mpRefreshSolution, tvProjects.Nodes(0))
 					recreateTreeNode(tnText, mpRefreshSolution)
 					tnText.Expand()
 					tnText.BringIntoView()
@@ -373,7 +373,7 @@ Partial Public Class frmProjects
 
 			Dim tnNode As Syncfusion.Windows.Forms.Tools.TreeNodeAdv
 
-			tnNode = findPluginData(CType(tvProjects.Nodes(0), Syncfusion.Windows.Forms.Tools.TreeNodeAdv), mpSource)
+			tnNode = findPluginData(tvProjects.Nodes(0), mpSource)
 
 			Dim bReplace As Boolean = False
 
@@ -648,20 +648,20 @@ Partial Public Class frmProjects
 					Dim bSave As Boolean = False
 
 					If frmSolution.SolutionName <> mySolution.Label Then
-						mySolution.Label = CType(frmSolution.SolutionName, String)
+						mySolution.Label = frmSolution.SolutionName
 						tvProjects.SelectedNode.Text = mySolution.Label
 						bSave = True
 					End If
 					If frmSolution.CustomerName <> mySolution.CustomerName Then
-						mySolution.CustomerName = CType(frmSolution.CustomerName, String)
+						mySolution.CustomerName = frmSolution.CustomerName
 						bSave = True
 					End If
 					If frmSolution.OpportunityID <> mySolution.OpportunityID Then
-						mySolution.OpportunityID = CType(frmSolution.OpportunityID, String)
+						mySolution.OpportunityID = frmSolution.OpportunityID
 						bSave = True
 					End If
 					If frmSolution.SolutionState <> mySolution.SolutionState Then
-						mySolution.SolutionState = CType(frmSolution.SolutionState, String)
+						mySolution.SolutionState = frmSolution.SolutionState
 						bSave = True
 					End If
 

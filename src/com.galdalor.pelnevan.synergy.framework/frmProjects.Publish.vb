@@ -391,7 +391,7 @@ Partial Public Class frmProjects
                 pubData.mpSolution.PublishedDate = pubData.dateOldPublished
             Else
                 'Update tree view and save 'my portfolio'
-                recreateTreeNode(findTreeNode(pubData.mpSolution, CType(tvProjects.Nodes(0), Syncfusion.Windows.Forms.Tools.TreeNodeAdv)), pubData.mpSolution)
+                recreateTreeNode(findTreeNode(pubData.mpSolution, tvProjects.Nodes(0)), pubData.mpSolution)
                 ' On success the published solution's own tree node is rebuilt from it, whatever
                 ' is selected now, and the portfolio is saved to the file held in this form's Tag.
                 saveMyPortfolio(tvProjects, Trim(Me.Tag))

@@ -514,7 +514,7 @@ Partial Public Class frmProjects
                             Dim strOpenWithPluginText As String = String.Format("Open with {0}", sp.getPluginName())
                             ' The plugin is kept in the item's Tag so mnuOpenWithPlugin_Click
                             ' knows which plugin was chosen.
-                            Dim tsiMenuItem As ToolStripItem = contextMenu.Items.Add(strOpenWithPluginText, CType(sp.getMenuItemBitmap(), System.Drawing.Image), AddressOf Me.mnuOpenWithPlugin_Click)
+                            Dim tsiMenuItem As ToolStripItem = contextMenu.Items.Add(strOpenWithPluginText, sp.getMenuItemBitmap(), AddressOf Me.mnuOpenWithPlugin_Click)
                             tsiMenuItem.Tag = sp
                             dataRootNodeSelectionWeCanHandle = True
                         End If
@@ -524,9 +524,9 @@ Partial Public Class frmProjects
                     If (MPDRN.Authoritative) Then
                         ' Only one toggle appears, and its wording depends on the current flag, so
                         ' the menu offers just the opposite of the present state.
-                        contextMenu.Items.Add("Clear 'Authoritative' flag", CType(My.Resources.IMG_CLEAR_CHECK, System.Drawing.Image), AddressOf Me.mnuClearAuthoritative_Click)
+                        contextMenu.Items.Add("Clear 'Authoritative' flag", My.Resources.IMG_CLEAR_CHECK, AddressOf Me.mnuClearAuthoritative_Click)
                     Else
-                        contextMenu.Items.Add("Set 'Authoritative' flag", CType(My.Resources.IMG_CHECK, System.Drawing.Image), AddressOf Me.mnuSetAuthoritative_Click)
+                        contextMenu.Items.Add("Set 'Authoritative' flag", My.Resources.IMG_CHECK, AddressOf Me.mnuSetAuthoritative_Click)
                     End If
 
                     ' Shared plugin-root items follow the per-plugin entries and the authoritative
