@@ -560,8 +560,7 @@ Partial Public Class frmProjects
     Private Sub mnuClearAuthoritative_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         If TypeOf tvProjects.SelectedNode.Tag Is MyPortfolioDataRootNode Then
-            Dim mymplug As Object = tvProjects.SelectedNode.Tag
-            Dim MPDRN As MyPortfolioDataRootNode = CType(mymplug, MyPortfolioDataRootNode)
+            Dim MPDRN As MyPortfolioDataRootNode = CType(tvProjects.SelectedNode.Tag, MyPortfolioDataRootNode)
             MPDRN.Authoritative = False
 
             recreateTreeNode(Me.tvProjects.SelectedNode, MPDRN)
@@ -578,8 +577,7 @@ Partial Public Class frmProjects
     Private Sub mnuSetAuthoritative_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         If TypeOf tvProjects.SelectedNode.Tag Is MyPortfolioDataRootNode Then
-            Dim mymplug As Object = tvProjects.SelectedNode.Tag
-            Dim MPDRN As MyPortfolioDataRootNode = CType(mymplug, MyPortfolioDataRootNode)
+            Dim MPDRN As MyPortfolioDataRootNode = CType(tvProjects.SelectedNode.Tag, MyPortfolioDataRootNode)
             MPDRN.Authoritative = True
 
             ' If conflicts are not resolved the flag is put back, and the tree node is left as it
