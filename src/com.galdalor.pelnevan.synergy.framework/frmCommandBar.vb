@@ -93,25 +93,25 @@ Public Class frmCommandBar
             ' With no controls the upper bound is -1, so the array is empty, no loop runs and
             ' ExpandedHeight becomes 38.
             Dim myArray(cgPanel.Controls.Count - 1) As Control
-            Dim maxIndex As Integer
+            Dim minIndex As Integer
 
             For i = 0 To cgPanel.Controls.Count - 1
                 myArray(i) = cgPanel.Controls(i)
             Next
 
-            ' Selection sort by ascending Y; maxIndex actually tracks the smallest Y found so far.
+            ' Selection sort by ascending Y; minIndex tracks the smallest Y found so far.
             For i = 0 To cgPanel.Controls.Count - 1
-                maxIndex = i
+                minIndex = i
                 For j = i + 1 To cgPanel.Controls.Count - 1
-                    If myArray(j).Location.Y < myArray(maxIndex).Location.Y Then
-                        maxIndex = j
+                    If myArray(j).Location.Y < myArray(minIndex).Location.Y Then
+                        minIndex = j
                     End If
                 Next
 
-                If Not maxIndex = i Then
+                If Not minIndex = i Then
                     Dim temp As Control = myArray(i)
-                    myArray(i) = myArray(maxIndex)
-                    myArray(maxIndex) = temp
+                    myArray(i) = myArray(minIndex)
+                    myArray(minIndex) = temp
                 End If
             Next
 
