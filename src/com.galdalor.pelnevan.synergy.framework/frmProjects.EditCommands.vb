@@ -15,7 +15,7 @@ Partial Public Class frmProjects
 
 	Private Sub mnuAddServices_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAddServices.Click
 
-		Dim x As String
+		Dim strNewLabel As String
 
 		Dim newService As MyPortfolioServices
 
@@ -30,13 +30,13 @@ Partial Public Class frmProjects
 		' with the name unchanged adds nothing.
 		If frmAddServices.tbServiceName.Text <> frmAddServices.tbOriginalServiceName.Text Then
 			' The name is the box's whole text, trimmed (its ToString cuts a long text short).
-			x = Trim(frmAddServices.tbServiceName.Text)
+			strNewLabel = Trim(frmAddServices.tbServiceName.Text)
 			' The new service is built with the selected node's data as its parent. The selected
 			' tree node is also passed to the factory so that the new tree node is created beneath
 			' it.
 			newService = New MyPortfolioServices(CType(tvProjects.SelectedNode.Tag, MyPortfolioNode))
-			newService.Label = x
-			newService.TextData = x
+			newService.Label = strNewLabel
+			newService.TextData = strNewLabel
 			newNode = MyPortfolioNodeFactory.Instance.createTreeNodeAdv(newService, tvProjects.SelectedNode, bDisplayAllNodes, False)
 			newNode.BringIntoView()
 
@@ -181,7 +181,7 @@ Partial Public Class frmProjects
 		Dim mpSource As MyPortfolioNode = CType(tvProjects.SelectedNode.Tag, MyPortfolioNode)
 		mpSource.Parent.Children.Remove(mpSource)
 		tvProjects.SelectedNode.Remove()
-		m_CutCopyNode = 1
+		m_CutCopyMode = 1
 
 		btnSave.Enabled = True
 	End Sub
@@ -191,7 +191,7 @@ Partial Public Class frmProjects
 		' Paste does nothing until a cut or copy has stored a node. A copy's stored node is never
 		' cleared here, so pasting a copy again produces another clone each time.
 		If Not m_OldSelectNode Is Nothing Then
-			Dim bResult As Boolean
+			Dim bCopy As Boolean
 			Dim mpSource As MyPortfolioNode
 			Dim mpTarget As MyPortfolioNode
 			Dim tnChild As Syncfusion.Windows.Forms.Tools.TreeNodeAdv
@@ -199,18 +199,18 @@ Partial Public Class frmProjects
 			mpSource = CType(tnChild.Tag, MyPortfolioNode)
 			mpTarget = CType(tvProjects.SelectedNode.Tag, MyPortfolioNode)
 
-			bResult = False
+			bCopy = False
 
 			' On a copy the source data is cloned and given new IDs, with the old solution IDs
 			' recorded and publish values cleared. On a cut the detached data node and its existing
 			' tree node are used as they are. Either way its parent is set to the target once the
 			' paste goes ahead.
-			If m_CutCopyNode = 2 Then
+			If m_CutCopyMode = 2 Then
 				' copy
 				mpSource = MyPortfolioNodeFactory.Instance.cloneNode(mpSource)
 				generateNewNodeIds(mpSource, True, True, True)
 
-				bResult = True
+				bCopy = True
 			End If
 
 			' The tree and the data only change when resolveAuthoritativeDataConflicts returns True
@@ -228,7 +228,7 @@ Partial Public Class frmProjects
 
 				' Only a copy needs a new tree node. A cut reuses the tree node removed earlier,
 				' so its expansion state and children come back with it.
-				If bResult = True Then
+				If bCopy = True Then
 
 					tnChild = MyPortfolioNodeFactory.Instance.createTreeNodeAdv(mpSource, Nothing, bDisplayAllNodes, False)
 				End If
@@ -236,15 +236,15 @@ Partial Public Class frmProjects
 				selParent.Nodes.Add(tnChild)
 
 				If Not mpRefreshSolution Is Nothing Then
-					Dim tnText As Syncfusion.Windows.Forms.Tools.TreeNodeAdv
+					Dim tnSolution As Syncfusion.Windows.Forms.Tools.TreeNodeAdv
 					' The solution's tree node is located by searching from the root node and then
 					' rebuilt through recreateTreeNode, so its display reflects the pasted
 					' content.
-					tnText = findTreeNode(mpRefreshSolution, tvProjects.Nodes(0))
-					recreateTreeNode(tnText, mpRefreshSolution)
-					tnText.Expand()
-					tnText.BringIntoView()
-					tnText.Checked = True
+					tnSolution = findTreeNode(mpRefreshSolution, tvProjects.Nodes(0))
+					recreateTreeNode(tnSolution, mpRefreshSolution)
+					tnSolution.Expand()
+					tnSolution.BringIntoView()
+					tnSolution.Checked = True
 				End If
 
 				selParent.Expand()
@@ -259,7 +259,7 @@ Partial Public Class frmProjects
 				tvProjects.EndUpdate()
 				btnSave.Enabled = True
 				' A cut node is pasted once: it is now in the tree, and cannot go in a second place.
-				If m_CutCopyNode = 1 Then m_OldSelectNode = Nothing
+				If m_CutCopyMode = 1 Then m_OldSelectNode = Nothing
 			End If
 		End If
 	End Sub
@@ -269,7 +269,7 @@ Partial Public Class frmProjects
 		' Copy only records the selected node and mode. Nothing is cloned until paste, so the
 		' clone reflects the source as it is at paste time.
 		m_OldSelectNode = tvProjects.SelectedNode
-		m_CutCopyNode = 2
+		m_CutCopyMode = 2
 
 	End Sub
 

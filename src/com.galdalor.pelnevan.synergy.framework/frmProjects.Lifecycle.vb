@@ -17,7 +17,7 @@ Partial Public Class frmProjects
     ' DetailsPane (which is different for each plugin). Thus, each plugin that
     ' wants to set up a DetailsPane must know what this node is ahead of time.
 
-    Private n As New frmProjectsPrint
+    Private frmPrint As New frmProjectsPrint
 
     Private Cancelled As Boolean = True
 
@@ -178,11 +178,11 @@ Partial Public Class frmProjects
 
         ' The whole tvProjects tree is copied into the print form's TreeView1 (emptied of the last
         ' print's copy) and fully expanded before that form is shown modally.
-        n.TreeView1.Nodes.Clear()
+        frmPrint.TreeView1.Nodes.Clear()
         IterateTreeNodesToPrint(Me.tvProjects.Nodes, Nothing)
 
-        n.TreeView1.ExpandAll()
-        n.ShowDialog()
+        frmPrint.TreeView1.ExpandAll()
+        frmPrint.ShowDialog()
 
 
     End Sub
@@ -206,12 +206,12 @@ Partial Public Class frmProjects
 
                 ' Selecting rootNode and then adding to SelectedNode.Nodes places the copy under
                 ' rootNode.
-                n.TreeView1.SelectedNode = rootNode
-                n.TreeView1.SelectedNode.Nodes.Add(ChildNode)
+                frmPrint.TreeView1.SelectedNode = rootNode
+                frmPrint.TreeView1.SelectedNode.Nodes.Add(ChildNode)
 
             Else
-                n.TreeView1.Nodes.Add(ChildNode)
-                n.TreeView1.SelectedNode = ChildNode
+                frmPrint.TreeView1.Nodes.Add(ChildNode)
+                frmPrint.TreeView1.SelectedNode = ChildNode
             End If
 
             IterateTreeNodesToPrint(tnode.Nodes, ChildNode)   ' will recursively call itself

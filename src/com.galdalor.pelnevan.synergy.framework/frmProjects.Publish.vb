@@ -498,7 +498,7 @@ Partial Public Class frmProjects
     ''' changed.
     ''' </summary>
     Private Function resolveAuthoritativeDataConflicts(ByVal mpCurrentData As MyPortfolioNode, ByVal mpNewData As MyPortfolioNode)
-        Dim btnResult As Boolean = True
+        Dim bResult As Boolean = True
 
         If (Not mpCurrentData Is Nothing) And (Not mpNewData Is Nothing) Then
             Dim mpCurrent As MyPortfolioNode = mpCurrentData
@@ -545,7 +545,7 @@ Partial Public Class frmProjects
                                     dlgSelect.Dispose()
 
                                     If (btnDlgResults = Windows.Forms.DialogResult.Cancel) Then
-                                        btnResult = False
+                                        bResult = False
                                         ' Exit For here leaves only the inner loop; the check
                                         ' after it ends the outer loop as well.
                                         Exit For
@@ -559,7 +559,7 @@ Partial Public Class frmProjects
                             End If
                         Next mpCurrentNode
 
-                        If Not btnResult Then
+                        If Not bResult Then
                             Exit For
                         End If
                     Next mpNewNode
@@ -567,7 +567,7 @@ Partial Public Class frmProjects
                     ' Flags are cleared only after every dialog has been answered, so cancelling a
                     ' later dialog also drops the choices already made. BeginUpdate and EndUpdate
                     ' batch the node rebuilds into one repaint.
-                    If btnResult And listNodesToClear.Count > 0 Then
+                    If bResult And listNodesToClear.Count > 0 Then
                         Me.tvProjects.BeginUpdate()
                         For Each mpNodeToClear As MyPortfolioDataRootNode In listNodesToClear
                             mpNodeToClear.Specifications.AuthoritativeResult = False
@@ -586,7 +586,7 @@ Partial Public Class frmProjects
             End If
         End If
 
-        Return btnResult
+        Return bResult
 
     End Function
 

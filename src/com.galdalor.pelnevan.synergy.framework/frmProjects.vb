@@ -94,10 +94,10 @@ Partial Public Class frmProjects
     Private lvwColumnSorter As ListViewColumnSorter
     Private m_OldSelectNode As TreeNodeAdv
     ''' <summary>
-    ''' Stored as an Integer rather than a TreeNodeAdv reference, so it identifies the cut or copied
-    ''' item by number and not by node object. It starts at 0 until it is set.
+    ''' How m_OldSelectNode was taken: 1 after a cut, 2 after a copy; it starts at 0 until either
+    ''' is done.
     ''' </summary>
-    Private m_CutCopyNode As Integer
+    Private m_CutCopyMode As Integer
 
     Private originalText As String
     'When viewing projects, only show nodes visible to user or show all nodes
