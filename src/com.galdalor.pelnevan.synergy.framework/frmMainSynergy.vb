@@ -1,9 +1,5 @@
 #Region " Imports "
 
-#Region " Imports "
-
-
-#End Region
 
 #End Region
 
@@ -20,8 +16,6 @@ Imports WeifenLuo.WinFormsUI.Docking
 ''' (CounterProject, CounterPartnerCenter, CounterCheckforUpdates).
 ''' </summary>
 Public Class frmMainSynergy
-
-#Region " Declarations "
 
 #Region " Declarations "
 
@@ -70,10 +64,6 @@ Public Class frmMainSynergy
 
 #End Region
 
-#End Region
-
-#Region " Main UI Event Handling "
-
 #Region " Main UI Event Handling "
 
     Private Sub AboutSynergyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutSynergyToolStripMenuItem.Click
@@ -106,10 +96,6 @@ Public Class frmMainSynergy
     End Sub
 
 #End Region
-
-#End Region
-
-#Region " Frame functions "
 
 #Region " Frame functions "
 
@@ -477,10 +463,6 @@ Public Class frmMainSynergy
     End Sub
 
 #End Region
-
-#End Region
-
-#Region " Frame event handlers "
 
 #Region " Frame event handlers "
 
@@ -898,10 +880,6 @@ Public Class frmMainSynergy
 
 #End Region
 
-#End Region
-
-#Region " "
-
 #Region " "
 
     Private Sub MyPortfolioToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyPortfolioToolStripMenuItem.Click
@@ -1025,8 +1003,6 @@ Public Class frmMainSynergy
 
     End Sub
 
-
-#End Region
 
 #End Region
 
