@@ -295,9 +295,8 @@ Public Module VisioEngine
 
                     myPage.PageSheet.CellsSRC(Visio.VisSectionIndices.visSectionObject, Visio.VisRowIndices.visRowPage, Visio.VisCellIndices.visPageHeight).FormulaU = dr.PageHeight
                     myPage.PageSheet.CellsSRC(Visio.VisSectionIndices.visSectionObject, Visio.VisRowIndices.visRowPage, Visio.VisCellIndices.visPageWidth).FormulaU = dr.PageWidth
-                    ' PageScale is converted to text with CStr because FormulaU takes a formula
-                    ' string; the DrawSizeType cell is then given the literal formula 2.
-                    myPage.PageSheet.CellsSRC(Visio.VisSectionIndices.visSectionObject, Visio.VisRowIndices.visRowPage, Visio.VisCellIndices.visPageScale).FormulaU = CStr(dr.PageScale)
+                    ' The DrawSizeType cell is given the literal formula 2.
+                    myPage.PageSheet.CellsSRC(Visio.VisSectionIndices.visSectionObject, Visio.VisRowIndices.visRowPage, Visio.VisCellIndices.visPageScale).FormulaU = dr.PageScale
                     myPage.PageSheet.CellsSRC(Visio.VisSectionIndices.visSectionObject, Visio.VisRowIndices.visRowPage, Visio.VisCellIndices.visPageDrawSizeType).FormulaU = "2"
                 Catch ex As Exception
                     ASPEN_Util.HandleEx(ex, True)

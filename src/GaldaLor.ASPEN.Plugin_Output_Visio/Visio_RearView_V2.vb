@@ -147,7 +147,7 @@ Module Visio_RearView_V2
                 shelfmaster = "DS14mk2 AT empty rear"
         End Select
 
-        myShape = CType(currentPageObj.Drop(CType(disks_Stencil.Masters.ItemU(shelfmaster), Visio.Master), x, y), Visio.Shape)
+        myShape = currentPageObj.Drop(disks_Stencil.Masters.ItemU(shelfmaster), x, y)
         Dim refDesignator As Integer = 41
 
         ' Chr(34) quotes the value so Visio stores it as a string, e.g. ShelfID 3 becomes the
@@ -456,7 +456,7 @@ Module Visio_RearView_V2
                 cardMaster = "X2055A vertical"
         End Select
 
-        mycard = CType(currentPageObj.Drop(CType(iocard_Stencil.Masters.ItemU(cardMaster), Visio.Master), 0, 0), Visio.Shape)
+        mycard = currentPageObj.Drop(iocard_Stencil.Masters.ItemU(cardMaster), 0, 0)
         Return mycard
 
     End Function
@@ -469,7 +469,7 @@ Module Visio_RearView_V2
 
         Dim connectorShape As Visio.Shape
 
-        connectorShape = CType(currentPageObj.Drop(CType(basic_Stencil.Masters.ItemU("Dynamic connector"), Visio.Master), 1, 5), Visio.Shape)
+        connectorShape = currentPageObj.Drop(basic_Stencil.Masters.ItemU("Dynamic connector"), 1, 5)
 
         connectorShape.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowShapeLayout, VisCellIndices.visSLOLineRouteExt).FormulaU = 1
         connectorShape.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowShapeLayout, VisCellIndices.visSLORouteStyle).FormulaU = 16
@@ -509,7 +509,7 @@ Module Visio_RearView_V2
                 Modulemaster = "AT-FCX Module A"
         End Select
 
-        Dim ModuleShape As Visio.Shape = CType(currentPageObj.Drop(CType(disks_Stencil.Masters.ItemU(Modulemaster), Visio.Master), 0, 0), Visio.Shape)
+        Dim ModuleShape As Visio.Shape = currentPageObj.Drop(disks_Stencil.Masters.ItemU(Modulemaster), 0, 0)
 
         If ModuleSlot = "B" Then
             mod_begin = "Connections.ModuleBBegin"
