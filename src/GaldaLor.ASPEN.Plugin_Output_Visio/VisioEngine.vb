@@ -437,10 +437,8 @@ Public Module VisioEngine
     ''' against the master's local name.
     ''' </summary>
     Public Function make_chassis_rear(ByVal x As Double, ByVal y As Double, ByVal model As String) As Visio.Shape
-        Dim NewChassis As Visio.Shape
         Dim RearObjName As String = model & " rear empty"
-        NewChassis = currentPageObj.Drop(fas_Stencil.Masters.Item(RearObjName), x, y)
-        Return NewChassis
+        Return currentPageObj.Drop(fas_Stencil.Masters.Item(RearObjName), x, y)
     End Function
 
     ''' <summary>
@@ -486,7 +484,6 @@ Public Module VisioEngine
     ''' </summary>
     Public Function make_head_rear(ByVal x As Double, ByVal y As Double, ByVal model As String) As Visio.Shape
         ' Add the appropriate head to which the front and rear will be attached
-        Dim newHead As Visio.Shape
         Dim HeadName As String
 
         If model Like "FAS20[0-9]0" Or model Like "FAS2[57]0" Then
@@ -495,9 +492,7 @@ Public Module VisioEngine
             HeadName = model & " rear"      ' 3140, 3160, 3170, 3210, 3240, 3270
         End If
 
-        newHead = currentPageObj.Drop(fas_Stencil.Masters.ItemU(HeadName), x, y)
-
-        Return newHead
+        Return currentPageObj.Drop(fas_Stencil.Masters.ItemU(HeadName), x, y)
     End Function
     Public Sub label_head_rear(ByVal head_shape As Visio.Shape, ByVal hostname As String)
         'this sub sets up the label for the front view and the rear view shapes

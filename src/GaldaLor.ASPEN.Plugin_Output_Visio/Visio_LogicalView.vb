@@ -781,8 +781,7 @@ Module Visio_LogicalView
     Public Function getLunList(ByVal volumeID As Integer) As FilerDataSet.LUNRow()
         ' All LUN rows whose volumeID matches, in the order Select returns them. LUN pieces
         ' are cut in this same order.
-        Dim rows As FilerDataSet.LUNRow() = ASPEN_Globals.FilerDS.LUN.Select("volumeID=" + volumeID.ToString)
-        Return rows
+        Return ASPEN_Globals.FilerDS.LUN.Select("volumeID=" + volumeID.ToString)
     End Function
 
     ' Determine Snaplen and Lunlen

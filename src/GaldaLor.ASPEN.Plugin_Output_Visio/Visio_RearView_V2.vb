@@ -135,7 +135,6 @@ Module Visio_RearView_V2
     Public Function make_shelf_rear(ByVal ShelfType As String, ByVal ShelfID As Integer, ByVal x As Double, ByVal y As Double) As Visio.Shape
 
         Dim myShape As Visio.Shape
-        Dim mynewShape As Visio.Shape
         Dim shelfmaster As String = "DS14mk2 FC empty rear"
         
         Select Case ShelfType
@@ -154,9 +153,7 @@ Module Visio_RearView_V2
         ' formula "3".
         myShape.Cells("Prop.ShelfID.Value").FormulaU = Chr(34) & ShelfID & Chr(34)
 
-        mynewShape = myShape
-
-        Return mynewShape
+        Return myShape
 
     End Function
 
@@ -438,7 +435,6 @@ Module Visio_RearView_V2
     ''' </summary>
     Function makeCardShape(ByVal CardDescription As String) As Visio.Shape
 
-        Dim mycard As Visio.Shape
         Dim cardMaster As String
         Select Case CardDescription
 
@@ -456,8 +452,7 @@ Module Visio_RearView_V2
                 cardMaster = "X2055A vertical"
         End Select
 
-        mycard = currentPageObj.Drop(iocard_Stencil.Masters.ItemU(cardMaster), 0, 0)
-        Return mycard
+        Return currentPageObj.Drop(iocard_Stencil.Masters.ItemU(cardMaster), 0, 0)
 
     End Function
 
