@@ -516,7 +516,7 @@ Public Module VisioEngine
         head_shape.CellsSRC(Visio.VisSectionIndices.visSectionCharacter, 0, 1).FormulaU = "0"
 
         ' Set the horizontal alignment of the text.
-        head_shape.CellsSRC(Visio.VisSectionIndices.visSectionParagraph, 0, 6).FormulaU = "0"
+        head_shape.CellsSRC(Visio.VisSectionIndices.visSectionParagraph, 0, Visio.VisCellIndices.visHorzAlign).FormulaU = "0"
 
         'insert custom property of hostname then label it.
         head_shape.Cells("Prop.NetworkName.Value").FormulaU = """" & hostname & """"
@@ -545,11 +545,11 @@ Public Module VisioEngine
 
         With myshape
             Dim Cellname As Visio.Cell = myshape.CellsU("BeginX")
-            Dim CellGlue As Visio.Cell = cab.CellsSRC(7, begin_num, 0)
+            Dim CellGlue As Visio.Cell = cab.CellsSRC(Visio.VisSectionIndices.visSectionConnectionPts, begin_num, 0)
             Cellname.GlueTo(CellGlue)
 
             CellName = myshape.CellsU("EndX")
-            CellGlue = cab.CellsSRC(7, end_num, 0)
+            CellGlue = cab.CellsSRC(Visio.VisSectionIndices.visSectionConnectionPts, end_num, 0)
             CellName.GlueTo(CellGlue)
         End With
 

@@ -460,7 +460,7 @@ Module Visio_LogicalView
                                  VisRowIndices.visRowLine, VisCellIndices.visLineColor).FormulaU = "19"
 
             ' Applies value 17 to the property at index 2, only over the boldtext range.
-            c.CharProps(2) = 17
+            c.CharProps(VisCellIndices.visCharacterStyle) = 17
 
         End Sub
     End Class

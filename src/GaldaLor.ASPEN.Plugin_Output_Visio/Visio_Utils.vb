@@ -57,11 +57,11 @@ Public Module Visio_Utils
         ' evaluating it as a formula; rows 0, 1 and 2 of the section receive project, title and
         ' the constant "1".
         foo = """" + project + """"
-        a.CellsSRC(243, arrayID, 0).FormulaU = foo
+        a.CellsSRC(VisSectionIndices.visSectionProp, arrayID, 0).FormulaU = foo
         arrayID = 1
-        a.CellsSRC(243, arrayID, 0).FormulaU = """" + title + """"
+        a.CellsSRC(VisSectionIndices.visSectionProp, arrayID, 0).FormulaU = """" + title + """"
         arrayID = 2
-        a.CellsSRC(243, arrayID, 0).FormulaU = """" + "1" + """"
+        a.CellsSRC(VisSectionIndices.visSectionProp, arrayID, 0).FormulaU = """" + "1" + """"
         vizApp.EndUndoScope(undoscope, True)
 
         Return a
@@ -71,41 +71,41 @@ Public Module Visio_Utils
         Dim myVizObj As Shape
         myVizObj = currentPageObj.Drop(cab_Stencil.Masters.ItemU("42U Cabinet"), x, y)
         ' This is the same cell that label_head and label_shelf_rear also set to FALSE.
-        myVizObj.CellsSRC(1, 17, 5).FormulaU = "FALSE"
+        myVizObj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowMisc, 5).FormulaU = "FALSE"
         Return myVizObj
     End Function
     Sub change_scale_to_12inch_per_foot()
         'gives us more room vertically
-        currentPageObj.PageSheet.CellsSRC(1, 10, 1).FormulaU = "17 ft"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 0).FormulaU = "22 ft"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 4).FormulaU = "0.5 in"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 5).FormulaU = "1 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageHeight).FormulaU = "17 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageWidth).FormulaU = "22 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageScale).FormulaU = "0.5 in"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageDrawingScale).FormulaU = "1 ft"
         y_upper = 192.0
         y_lower = 18.0
 
     End Sub
     Sub change_scale_to_34inch_per_foot()
         'scale change to fit the layout
-        currentPageObj.PageSheet.CellsSRC(1, 10, 1).FormulaU = "11 ft 4 in"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 0).FormulaU = "14 ft 8 in"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 4).FormulaU = "0.75 in"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 5).FormulaU = "1 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageHeight).FormulaU = "11 ft 4 in"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageWidth).FormulaU = "14 ft 8 in"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageScale).FormulaU = "0.75 in"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageDrawingScale).FormulaU = "1 ft"
 
     End Sub
     Sub change_scale_to_1inch_per_foot()
         'scale change to fit the layout
-        currentPageObj.PageSheet.CellsSRC(1, 10, 1).FormulaU = "8 ft 6 in"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 0).FormulaU = "11 ft"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 4).FormulaU = "1 in"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 5).FormulaU = "1 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageHeight).FormulaU = "8 ft 6 in"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageWidth).FormulaU = "11 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageScale).FormulaU = "1 in"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageDrawingScale).FormulaU = "1 ft"
 
     End Sub
     Sub change_to_a4()
         ' The ratio cells are left untouched here, so the result depends on which scale routine
         ' ran before; at the 0.5 in per 1 ft ratio these sizes come to about 11.69 in by 8.27 in.
-        currentPageObj.PageSheet.CellsSRC(1, 10, 0).FormulaU = "23.385826771654 ft"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 1).FormulaU = "16.535433070866 ft"
-        currentPageObj.PageSheet.CellsSRC(1, 10, 6).FormulaU = "5"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageWidth).FormulaU = "23.385826771654 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageHeight).FormulaU = "16.535433070866 ft"
+        currentPageObj.PageSheet.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowPage, VisCellIndices.visPageDrawSizeType).FormulaU = "5"
     End Sub
     ''' <summary>
     ''' row is not used; the result is start_x for col 0 and steps colspace per column.
@@ -135,11 +135,11 @@ Public Module Visio_Utils
         ' The partner name is added only when both conditions hold, giving e.g. "nodeA/nodeB"; a
         ' partner passed without singleEnclosure is ignored.
         If singleEnclosure AndAlso PartnerHostname <> "" Then lbl = lbl + "/" + PartnerHostname
-        head_shape.CellsSRC(9, 0, 1).FormulaU = "Height*2400" ' get height to accomodate bigger font
-        head_shape.CellsSRC(9, 0, 0).FormulaU = "Width*0.5" ' get width to expand into aisle to make readable
-        head_shape.CellsSRC(1, 17, 5).FormulaU = "FALSE"
-        head_shape.CellsSRC(3, 0, 1).FormulaU = "1" 'get font size to grow locally only
-        head_shape.CellsSRC(1, 11, 5).FormulaU = "1" 'move text down below center
+        head_shape.CellsSRC(VisSectionIndices.visSectionControls, 0, 1).FormulaU = "Height*2400" ' get height to accomodate bigger font
+        head_shape.CellsSRC(VisSectionIndices.visSectionControls, 0, 0).FormulaU = "Width*0.5" ' get width to expand into aisle to make readable
+        head_shape.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowMisc, 5).FormulaU = "FALSE"
+        head_shape.CellsSRC(VisSectionIndices.visSectionCharacter, 0, 1).FormulaU = "1" 'get font size to grow locally only
+        head_shape.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, 5).FormulaU = "1" 'move text down below center
         ' The property is written before label_prop runs, because label_prop reads its current
         ' value to size the field range.
         head_shape.Cells("Prop.NetworkName.Value").FormulaU = """" + lbl + """"  'this puts the hostname from the head in                    
@@ -209,8 +209,8 @@ Public Module Visio_Utils
         End If
         loopbox.FillStyle = "None"
         loopbox.LineStyle = "Net Normal"
-        loopbox.CellsSRC(1, 2, 1).FormulaU = "19"
-        loopbox.CellsSRC(1, 2, 3).FormulaU = "0.0625ft"
+        loopbox.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowLine, VisCellIndices.visLineColor).FormulaU = "19"
+        loopbox.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowLine, VisCellIndices.visLineRounding).FormulaU = "0.0625ft"
     End Sub
     ''' <summary>
     ''' Draws a three-row table of five rectangles above y: a full-width header from y + 3 to y +
@@ -244,27 +244,27 @@ Public Module Visio_Utils
         stack_info_obj.TextStyle = "Net Normal"
         stack_info_obj.LineStyle = table_style
         stack_info_obj.FillStyle = table_style
-        stack_info_obj.CellsSRC(3, 0, 7).FormulaU = "6 pt"
+        stack_info_obj.CellsSRC(VisSectionIndices.visSectionCharacter, 0, VisCellIndices.visCharacterSize).FormulaU = "6 pt"
 
         a_module_obj = currentPageObj.DrawRectangle(x, y + 1.5, x + moduleLabelWidth, y + 3)
         a_module_obj.Text = "A Module:" 'port number and text
         a_module_obj.TextStyle = "Net Normal"
         a_module_obj.LineStyle = table_style
         a_module_obj.FillStyle = table_style
-        a_module_obj.CellsSRC(3, 0, 7).FormulaU = "4 pt"
-        a_module_obj.CellsSRC(4, 0, 6).FormulaU = "0"
-        a_module_obj.CellsSRC(1, 11, 0).FormulaU = label_margin
-        a_module_obj.CellsSRC(1, 11, 1).FormulaU = justify
+        a_module_obj.CellsSRC(VisSectionIndices.visSectionCharacter, 0, VisCellIndices.visCharacterSize).FormulaU = "4 pt"
+        a_module_obj.CellsSRC(VisSectionIndices.visSectionParagraph, 0, VisCellIndices.visHorzAlign).FormulaU = "0"
+        a_module_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkLeftMargin).FormulaU = label_margin
+        a_module_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkRightMargin).FormulaU = justify
 
         b_module_obj = currentPageObj.DrawRectangle(x, y, x + moduleLabelWidth, y + 1.5)
         b_module_obj.Text = "B Module:" 'port number and text
         b_module_obj.TextStyle = "Net Normal"
         b_module_obj.LineStyle = table_style
         b_module_obj.FillStyle = table_style
-        b_module_obj.CellsSRC(3, 0, 7).FormulaU = "4 pt"
-        b_module_obj.CellsSRC(4, 0, 6).FormulaU = "0"
-        b_module_obj.CellsSRC(1, 11, 0).FormulaU = label_margin
-        b_module_obj.CellsSRC(1, 11, 1).FormulaU = justify
+        b_module_obj.CellsSRC(VisSectionIndices.visSectionCharacter, 0, VisCellIndices.visCharacterSize).FormulaU = "4 pt"
+        b_module_obj.CellsSRC(VisSectionIndices.visSectionParagraph, 0, VisCellIndices.visHorzAlign).FormulaU = "0"
+        b_module_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkLeftMargin).FormulaU = label_margin
+        b_module_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkRightMargin).FormulaU = justify
 
         ' The port cells start where the label cells end, so the two columns share an edge and
         ' together fill tableWidth.
@@ -273,20 +273,20 @@ Public Module Visio_Utils
         a_port_obj.TextStyle = "Net Normal"
         a_port_obj.LineStyle = table_style
         a_port_obj.FillStyle = table_style
-        a_port_obj.CellsSRC(3, 0, 7).FormulaU = "5 pt"
-        a_port_obj.CellsSRC(4, 0, 6).FormulaU = "0"
-        a_port_obj.CellsSRC(1, 11, 0).FormulaU = label_margin
-        a_port_obj.CellsSRC(1, 11, 1).FormulaU = justify
+        a_port_obj.CellsSRC(VisSectionIndices.visSectionCharacter, 0, VisCellIndices.visCharacterSize).FormulaU = "5 pt"
+        a_port_obj.CellsSRC(VisSectionIndices.visSectionParagraph, 0, VisCellIndices.visHorzAlign).FormulaU = "0"
+        a_port_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkLeftMargin).FormulaU = label_margin
+        a_port_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkRightMargin).FormulaU = justify
 
         b_port_obj = currentPageObj.DrawRectangle(x + moduleLabelWidth, y, x + tableWidth, y + 1.5)
         b_port_obj.Text = b_port
         b_port_obj.TextStyle = "Net Normal"
         b_port_obj.LineStyle = table_style
         b_port_obj.FillStyle = table_style
-        b_port_obj.CellsSRC(3, 0, 7).FormulaU = "5 pt"
-        b_port_obj.CellsSRC(4, 0, 6).FormulaU = "0"
-        b_port_obj.CellsSRC(1, 11, 0).FormulaU = label_margin
-        b_port_obj.CellsSRC(1, 11, 1).FormulaU = justify
+        b_port_obj.CellsSRC(VisSectionIndices.visSectionCharacter, 0, VisCellIndices.visCharacterSize).FormulaU = "5 pt"
+        b_port_obj.CellsSRC(VisSectionIndices.visSectionParagraph, 0, VisCellIndices.visHorzAlign).FormulaU = "0"
+        b_port_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkLeftMargin).FormulaU = label_margin
+        b_port_obj.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowText, VisCellIndices.visTxtBlkRightMargin).FormulaU = justify
     End Sub
     ''' <summary>
     ''' col is not used; row 1 selects looptable_row1_y and every other row selects
@@ -302,15 +302,15 @@ Public Module Visio_Utils
     End Function
     Public Sub label_shelf_rear(ByVal ShelfShape As Shape, ByVal DiskSize As String, Optional ByVal Cabinet As Long = 0, Optional ByVal CabinetSlot As Long = -1)
         'puts a label in a odule with partno, shelfid, diskcount, diskkind
-        ShelfShape.CellsSRC(9, 0, 1).FormulaU = "Height*2400" ' get height to accomodate bigger font
-        ShelfShape.CellsSRC(9, 0, 0).FormulaU = "Width*0.93" ' get width to expand into aisle to make readable
-        ShelfShape.CellsSRC(1, 17, 5).FormulaU = "FALSE" ' flip back
-        ShelfShape.CellsSRC(3, 0, 1).FormulaU = "0" ' get font size to standard
-        ShelfShape.CellsSRC(4, 0, 6).FormulaU = "0"
+        ShelfShape.CellsSRC(VisSectionIndices.visSectionControls, 0, 1).FormulaU = "Height*2400" ' get height to accomodate bigger font
+        ShelfShape.CellsSRC(VisSectionIndices.visSectionControls, 0, 0).FormulaU = "Width*0.93" ' get width to expand into aisle to make readable
+        ShelfShape.CellsSRC(VisSectionIndices.visSectionObject, VisRowIndices.visRowMisc, 5).FormulaU = "FALSE" ' flip back
+        ShelfShape.CellsSRC(VisSectionIndices.visSectionCharacter, 0, 1).FormulaU = "0" ' get font size to standard
+        ShelfShape.CellsSRC(VisSectionIndices.visSectionParagraph, 0, VisCellIndices.visHorzAlign).FormulaU = "0"
         ' Cabinet 0 and slot −1 are the defaults meaning "not given"; the smaller 4 pt font and
         ' the cabinet line both require both values.
         If (Cabinet <> 0) And (CabinetSlot <> -1) Then
-            ShelfShape.CellsSRC(3, 0, 7).FormulaU = "4 pt"
+            ShelfShape.CellsSRC(VisSectionIndices.visSectionCharacter, 0, VisCellIndices.visCharacterSize).FormulaU = "4 pt"
         End If
         ' Text is rebuilt in order: the part number field overwrites the start, then the disk
         ' size, "Shelf ID: " and the shelf id field are each appended on new lines.
