@@ -180,8 +180,8 @@ Module Visio_LogicalView
 
                 ' col counts volumes placed in the current sub-container. With col 4, next_row
                 ' is 1 (second grid row) and row is 1, which SetAggrCoords uses as the column.
-                next_row = Math.Floor(col / 3)
-                row = col Mod 3
+                next_row = Math.Floor(col / volume_columns)
+                row = col Mod volume_columns
                 If heights(next_row) < h2 Then
                     heights(next_row) = h2
                 End If
@@ -215,7 +215,7 @@ Module Visio_LogicalView
                         Array.Clear(heights, 0, heights.Length)
                         heights(next_row) = h2
                         nextRow_start_y = 0
-                        vol_start_y = 192
+                        vol_start_y = max_y
                         aggrSubContain = New AggrSubContainer()
                     End If
 
@@ -251,12 +251,12 @@ Module Visio_LogicalView
                             h = topy
                             ' LUNs that fit in the clipped height, rounded down. For example,
                             ' topy 14.9 gives (14.9 - 0.9) / 2.8 = 5, and topy 16 gives 5 too.
-                            vol_luns = Int((h - 0.5 - 0.4) / 2.8)
+                            vol_luns = Int((h - lun_margin_top - lun_margin_bottom) / lun_h)
                         Else
                             vol_luns = lRows.Length - lun_cnt
                         End If
 
-                        row = col Mod 3
+                        row = col Mod volume_columns
                         ' When not even one LUN fits, nothing is added for this pass and the
                         ' leftover loop below takes the remaining LUNs.
                         If vol_luns <= 0 Then
@@ -270,7 +270,7 @@ Module Visio_LogicalView
                         h2 = h2 + h
                         lun_cnt = lun_cnt + vol_luns
                         startIndex = lun_cnt
-                    Loop Until col Mod 3 = 0 Or lun_cnt >= lRows.Length
+                    Loop Until col Mod volume_columns = 0 Or lun_cnt >= lRows.Length
 
                     ' handled leftover LUN (if any)
                     Dim hasLeftover As Boolean = False
@@ -297,7 +297,7 @@ Module Visio_LogicalView
                         Array.Clear(heights, 0, heights.Length)
                         ' A fresh sub-container is assumed to start at 192, leaving 192 - 26 =
                         ' 166 for LUN pieces.
-                        topy = 192 - 26
+                        topy = max_y - 26
                         aggrSubContain = New AggrSubContainer()
 
 
@@ -309,7 +309,7 @@ Module Visio_LogicalView
                             h = getVolHeight(lRows.Length - lun_cnt)
                             If h > topy Then
                                 h = topy
-                                vol_luns = Int((h - 0.5 - 0.4) / 2.8)
+                                vol_luns = Int((h - lun_margin_top - lun_margin_bottom) / lun_h)
                             Else
                                 vol_luns = lRows.Length - lun_cnt
                             End If
@@ -324,8 +324,8 @@ Module Visio_LogicalView
                             col = col + 1
                             h2 = h2 + h
                             lun_cnt = lun_cnt + vol_luns
-                            next_row = Math.Floor(col / 3)
-                            row = col Mod 3
+                            next_row = Math.Floor(col / volume_columns)
+                            row = col Mod volume_columns
                             If heights(next_row) < h Then
                                 heights(next_row) = h
                             End If
@@ -337,7 +337,7 @@ Module Visio_LogicalView
                     Loop
                     ' Later volumes are measured against a full page because the last
                     ' sub-container now begins on a fresh page.
-                    If hasLeftover Then vol_start_y = 192
+                    If hasLeftover Then vol_start_y = max_y
 
                 End If
             Next
@@ -681,7 +681,7 @@ Module Visio_LogicalView
         Dim legend_height As Double = 18
         ' Running top y on the current page. Each drawn sub-container moves it down, and a new
         ' page resets it to 192.
-        Dim legend_right_side As Double = 192
+        Dim legend_right_side As Double = max_y
         Dim legend_offset As Double = 228
 
         Dim AggrContain As AggrContainer
@@ -728,7 +728,7 @@ Module Visio_LogicalView
                 ' Breaks to a new page for every continued piece. A first piece also moves to
                 ' a new page when the page is already in use, fewer than 20 units would remain
                 ' below it, and it is shorter than 172.
-                If isContinued Or (legend_right_side < 192 AndAlso legend_right_side - aggrSubC.Height < 20 AndAlso aggrSubC.Height < 172) Then
+                If isContinued Or (legend_right_side < max_y AndAlso legend_right_side - aggrSubC.Height < min_y AndAlso aggrSubC.Height < 172) Then
                     container_index = container_index + 1
                     ' The index is incremented first, so the test is always true. The page
                     ' name and title both carry the new index.
@@ -740,7 +740,7 @@ Module Visio_LogicalView
                     'Draw Legend for continued container
                     logical_legend()
                     ' Resets the cursor to the top of the new page, below the legend.
-                    legend_right_side = 192
+                    legend_right_side = max_y
                 End If
 
                 ' Sub-containers with no positive height are skipped, and so is the cursor
@@ -770,9 +770,9 @@ Module Visio_LogicalView
         Dim vol_height As Double
 
         If lunCount > 1 Then
-            vol_height = (lunCount * 2.8) + 0.5 + 0.4
+            vol_height = (lunCount * lun_h) + lun_margin_top + lun_margin_bottom
         Else
-            vol_height = 2.8 + 0.5 + 0.4
+            vol_height = lun_h + lun_margin_top + lun_margin_bottom
         End If
         Return vol_height
     End Function
@@ -818,17 +818,17 @@ Module Visio_LogicalView
                        ByVal SnapShotSpace As Double, ByVal FractionalReserve As Double)
 
             Me.LUNName = name
-            Me.h = 2.8 'LUN container height in inches
+            Me.h = lun_h 'LUN container height in inches
             Me.FractionalReserve = FractionalReserve
             Me.SnapSpace = SnapShotSpace
             Me.SpaceReserved = SpaceReserved
             If Me.SpaceReserved Then
-                Me.lun_w = 72 * (1 / (1 + Me.FractionalReserve + Me.SnapSpace))
+                Me.lun_w = vol_w * (1 / (1 + Me.FractionalReserve + Me.SnapSpace))
             Else
-                Me.lun_w = 72
+                Me.lun_w = vol_w
             End If
-            Me.over_w = 72 * (Me.FractionalReserve / (1 + Me.FractionalReserve + Me.SnapSpace))
-            Me.snap_w = 72 * (Me.SnapSpace / (1 + Me.FractionalReserve + Me.SnapSpace))
+            Me.over_w = vol_w * (Me.FractionalReserve / (1 + Me.FractionalReserve + Me.SnapSpace))
+            Me.snap_w = vol_w * (Me.SnapSpace / (1 + Me.FractionalReserve + Me.SnapSpace))
             Me.unit = unit
             Me.size = size
         End Sub
@@ -839,8 +839,8 @@ Module Visio_LogicalView
         ''' 3.2–6.0, measured up from the parent volume's bottom edge.
         ''' </summary>
         Public Sub Draw(ByVal parentshape As Visio.Shape, ByVal luncount As Long)
-            Dim y1 As Double = 0.4 + (luncount - 1) * 2.8
-            Dim y2 As Double = (luncount * 2.8) + 0.4
+            Dim y1 As Double = lun_margin_bottom + (luncount - 1) * lun_h
+            Dim y2 As Double = (luncount * lun_h) + lun_margin_bottom
 
             ' Create Lun Shape so that coordinates are relative to the parent shape
             LUNShape = draw_container2(parentshape, 0, y1, Me.lun_w, y2, _
@@ -910,7 +910,7 @@ Module Visio_LogicalView
             VolumeName = volRow.Name
             Size = volRow.Size
             SnapReserve = volRow.SnapReserve
-            w = 72 ' inch
+            w = vol_w ' inch
             Root = volRow.RootVolume
             ' MirrorSource is passed in here and shown later in the mirrored volume's label.
             Mirrored = DBHelper.isVolumeSnapMirrored(volumeID, MirrorSource)
@@ -935,7 +935,7 @@ Module Visio_LogicalView
             VolumeName = volRow.Name
             Size = volRow.Size
             SnapReserve = volRow.SnapReserve
-            w = 72 ' inch
+            w = vol_w ' inch
             Root = volRow.RootVolume
             Mirrored = DBHelper.isVolumeSnapMirrored(volumeID, MirrorSource)
             FractionalReserve = volRow.FractionalReserve / 100
