@@ -43,28 +43,28 @@ Public Module Visio_Utils
     End Function
     Public Function make_border(ByVal obj As Page, ByVal project As String, ByVal title As String) As Shape
         'drops the border shape on a page provided as b_object, with project and title
-        Dim a As Shape
-        Dim arrayID As Long
-        Dim foo As String
+        Dim border As Shape
+        Dim rowNum As Long
+        Dim projectValue As String
         Dim undoscope As Long
         ' The master is looked up by its universal name and dropped at 62.4, 50.4 in page units,
         ' so the border lands at the same spot on every page.
-        a = obj.Drop(ess_Stencil.Masters.ItemU("Small Title min margin"), 62.4, 50.4)
+        border = obj.Drop(ess_Stencil.Masters.ItemU("Small Title min margin"), 62.4, 50.4)
         '''''Put in the custom properties:
         undoscope = vizApp.BeginUndoScope("Custom Properties")
-        arrayID = 0
+        rowNum = 0
         ' Each value is wrapped in double quotes so Visio stores it as a text literal rather than
         ' evaluating it as a formula; rows 0, 1 and 2 of the section receive project, title and
         ' the constant "1".
-        foo = """" + project + """"
-        a.CellsSRC(VisSectionIndices.visSectionProp, arrayID, 0).FormulaU = foo
-        arrayID = 1
-        a.CellsSRC(VisSectionIndices.visSectionProp, arrayID, 0).FormulaU = """" + title + """"
-        arrayID = 2
-        a.CellsSRC(VisSectionIndices.visSectionProp, arrayID, 0).FormulaU = """" + "1" + """"
+        projectValue = """" + project + """"
+        border.CellsSRC(VisSectionIndices.visSectionProp, rowNum, 0).FormulaU = projectValue
+        rowNum = 1
+        border.CellsSRC(VisSectionIndices.visSectionProp, rowNum, 0).FormulaU = """" + title + """"
+        rowNum = 2
+        border.CellsSRC(VisSectionIndices.visSectionProp, rowNum, 0).FormulaU = """" + "1" + """"
         vizApp.EndUndoScope(undoscope, True)
 
-        Return a
+        Return border
     End Function
     Public Function make_cabinet(ByVal x As Double, ByVal y As Double) As Shape
         'makes 1 cabinet and returns the vizobject
