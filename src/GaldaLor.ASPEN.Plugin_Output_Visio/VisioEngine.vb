@@ -359,7 +359,7 @@ Public Module VisioEngine
     ''' is treated as a Visio shape.
     ''' </summary>
     Public Function make_head(ByVal obj As Object, ByVal model As String) As Visio.Shape
-        Dim Head As Visio.Shape = obj
+        Dim cabinet As Visio.Shape = obj
         Dim HeadStencil As String = model & " front"
         If model Like "FAS31[0-9]0" Then
             HeadStencil = model
@@ -369,7 +369,7 @@ Public Module VisioEngine
             Throw New Exception("Cannot find stencil for controller model: " & model)
         End If
 
-        make_head = Head.Drop(fas_Stencil.Masters.ItemU(HeadStencil), 0, 0)
+        make_head = cabinet.Drop(fas_Stencil.Masters.ItemU(HeadStencil), 0, 0)
     End Function
 
     ''' <summary>
@@ -384,10 +384,10 @@ Public Module VisioEngine
         'DiskModel is the name of the drive used in the shelf
         'DS14 mk4 FC for SAS and DS14 mk2 FC for SATA
 
-        Dim NewShelf, switch As Visio.Shape
+        Dim NewShelf, cabinet As Visio.Shape
         Dim ShelfStencil As String = "DS14 mk2 FC"
 
-        switch = obj
+        cabinet = obj
         If DiskModel Like "[0-9]*A *" Then        '.....this for "547A", 847 etc.
             ShelfStencil = "DS14 mk2 AT"
 
@@ -401,7 +401,7 @@ Public Module VisioEngine
 
         ' The shelf is dropped into the given parent shape at 60,48; callers such as
         ' move_shape_to_cabinet then glue it into its final position.
-        NewShelf = switch.Drop(disks_Stencil.Masters.ItemU("" & ShelfStencil & ""), 60, 48)
+        NewShelf = cabinet.Drop(disks_Stencil.Masters.ItemU("" & ShelfStencil & ""), 60, 48)
 
         '## SETTING NEW CUSTOM PROPERTY ##
         Dim vsoUndoScope As Long
