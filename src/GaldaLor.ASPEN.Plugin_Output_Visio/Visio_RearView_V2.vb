@@ -19,8 +19,7 @@ Imports Visio = Microsoft.Office.Interop.Visio
 Module Visio_RearView_V2
 
     ''' <summary>
-    ''' Set once per storage system and used in the page name; visoutput_filers_rear declares a
-    ''' local of the same name for its chassis key.
+    ''' Set once per storage system and used in the page name.
     ''' </summary>
     Dim ClusterName As String
     Dim loops As Long
@@ -199,15 +198,15 @@ Module Visio_RearView_V2
 
             ' Key shared by both heads of one chassis; the partner reads it with the indexer,
             ' which throws KeyNotFoundException unless the primary ran first.
-            Dim ClusterName As String = GetClusterNameByFilerID(fr.FilerID) & " Chassis"
+            Dim chassisKey As String = GetClusterNameByFilerID(fr.FilerID) & " Chassis"
 
             If partner = False Then
                 myShape = make_chassis_rear(loca_x, loca_y, fr.Model)
-                If Not (ControllerShapes.ContainsKey(ClusterName)) Then
-                    ControllerShapes.Add(ClusterName, myShape)
+                If Not (ControllerShapes.ContainsKey(chassisKey)) Then
+                    ControllerShapes.Add(chassisKey, myShape)
                 End If
             Else
-                myShape = ControllerShapes(ClusterName)
+                myShape = ControllerShapes(chassisKey)
             End If
         End If
 
@@ -261,8 +260,8 @@ Module Visio_RearView_V2
 
         Dim ControllerA As Visio.Shape
         Dim ControllerB As Visio.Shape
-        Dim diskshelfa As Visio.Shape
-        Dim diskshelfb As Visio.Shape
+        Dim ControllerAShape As Visio.Shape
+        Dim ControllerBShape As Visio.Shape
         Dim sca As ShelfCoordinates
         Dim myDiskShelf As FilerDataSet.DiskShelfRow = Nothing
         myDiskShelf = FilerDS.DiskShelf.FindByDiskShelfID(diskShelfID)
@@ -270,23 +269,23 @@ Module Visio_RearView_V2
         Dim ControllerBName As String = DBHelper.GetShelfModuleController(myDiskShelf.StackID, "B")
         Dim ControllerAID As Long = DBHelper.GetShelfModuleControllerID(myDiskShelf.StackID, "A")
         Dim ControllerBID As Long = DBHelper.GetShelfModuleControllerID(myDiskShelf.StackID, "B")
-        Dim ports As String = DBHelper.GetShelfModulePort(myDiskShelf.StackID, "A")
+        Dim porta As String = DBHelper.GetShelfModulePort(myDiskShelf.StackID, "A")
         Dim portb As String = DBHelper.GetShelfModulePort(myDiskShelf.StackID, "B")
-        Dim portout As String = DBHelper.GetShelfModulePort(myDiskShelf.StackID, "OutA")
-        Dim portstwo As String = DBHelper.GetShelfModulePort(myDiskShelf.StackID, "OutB")
+        Dim portouta As String = DBHelper.GetShelfModulePort(myDiskShelf.StackID, "OutA")
+        Dim portoutb As String = DBHelper.GetShelfModulePort(myDiskShelf.StackID, "OutB")
         Dim ControllerAslot As Long = DBHelper.GetShelfModuleControllerSlot(myDiskShelf.StackID, "A")
         Dim ControllerBslot As Long = DBHelper.GetShelfModuleControllerSlot(myDiskShelf.StackID, "B")
-        Dim Controlleroutslot As Long = DBHelper.GetShelfModuleControllerSlot(myDiskShelf.StackID, "OutA")
-        Dim Controllertwoslot As Long = DBHelper.GetShelfModuleControllerSlot(myDiskShelf.StackID, "OutB")
+        Dim ControllerOutAslot As Long = DBHelper.GetShelfModuleControllerSlot(myDiskShelf.StackID, "OutA")
+        Dim ControllerOutBslot As Long = DBHelper.GetShelfModuleControllerSlot(myDiskShelf.StackID, "OutB")
 
         ' All shelves of one loop share these keys, so they share a grid cell and differ only in
         ' ShelfID, which is passed to shelf_y.
-        Dim shelfAIndex As String = ControllerAName & ":" & ports
+        Dim shelfAIndex As String = ControllerAName & ":" & porta
         Dim shelfBIndex As String = ControllerBName & ":" & portb
 
         ' Without an A-side controller or port the stack has no cabling, and the shelf is not
         ' drawn.
-        If ControllerAName Is Nothing Or ports Is Nothing Then
+        If ControllerAName Is Nothing Or porta Is Nothing Then
             Exit Sub
         End If
 
@@ -304,14 +303,15 @@ Module Visio_RearView_V2
         End If
 
 
-        diskshelfa = Nothing
-        diskshelfb = Nothing
+        ControllerAShape = Nothing
+        ControllerBShape = Nothing
 
-        ' diskshelfa and diskshelfb first hold the A and B controller shapes and are replaced by
-        ' card shapes when a card slot is used; TryGetValue leaves Nothing when a name is missing.
-        ControllerShapes.TryGetValue(ControllerAName, diskshelfa)
+        ' ControllerAShape and ControllerBShape first hold the A and B controller shapes and are
+        ' replaced by card shapes when a card slot is used; TryGetValue leaves Nothing when a name
+        ' is missing.
+        ControllerShapes.TryGetValue(ControllerAName, ControllerAShape)
 
-        If ControllerBName IsNot Nothing Then ControllerShapes.TryGetValue(ControllerBName, diskshelfb)
+        If ControllerBName IsNot Nothing Then ControllerShapes.TryGetValue(ControllerBName, ControllerBShape)
 
         Dim loca_x As Double = shelf_x(sca.Row, sca.Column)
         Dim loca_y As Double = shelf_y(sca.Row, sca.Column, myDiskShelf.ShelfID)
@@ -328,49 +328,49 @@ Module Visio_RearView_V2
         ' colour formula "5" from the B side.
         If isShelfFirstInStack(myDiskShelf.DiskShelfID) Then
             If ControllerAslot = 0 Then
-                DrawFCLine(modulea, "Connections.LoopIn", diskshelfa, "Connections.Port_" & ports, "RGB(255,153,0)")
+                DrawFCLine(modulea, "Connections.LoopIn", ControllerAShape, "Connections.Port_" & porta, "RGB(255,153,0)")
             Else
                 ' The card port is the second character of the port string, e.g. "1a" gives "a"; a
                 ' string shorter than two characters makes Substring throw.
-                Dim PCIPort As String = ports.Substring(1, 1)
+                Dim PCIPort As String = porta.Substring(1, 1)
                 ' Builds the same "hostname:slot" key that DrawCard registered, so the cable ends
                 ' on the card instead of the controller.
-                PCICardShapes.TryGetValue(ControllerAName & ":" + CStr(ControllerAslot), diskshelfa)
-                DrawFCLine(modulea, "Connections.LoopIn", diskshelfa, "Connections.Port_" & PCIPort, "RGB(255,153,0)")
+                PCICardShapes.TryGetValue(ControllerAName & ":" + CStr(ControllerAslot), ControllerAShape)
+                DrawFCLine(modulea, "Connections.LoopIn", ControllerAShape, "Connections.Port_" & PCIPort, "RGB(255,153,0)")
             End If
-            If Not (diskshelfb Is Nothing) Then
+            If Not (ControllerBShape Is Nothing) Then
                 If ControllerBslot = 0 Then
-                    DrawFCLine(moduleb, "Connections.LoopIn", diskshelfb, "Connections.Port_" & portb, "5")
+                    DrawFCLine(moduleb, "Connections.LoopIn", ControllerBShape, "Connections.Port_" & portb, "5")
                 Else
                     Dim PCIPort As String = portb.Substring(1, 1)
-                    PCICardShapes.TryGetValue(ControllerBName & ":" & CStr(ControllerBslot), diskshelfb)
-                    DrawFCLine(moduleb, "Connections.LoopIn", diskshelfb, "Connections.Port_" & PCIPort, "5")
+                    PCICardShapes.TryGetValue(ControllerBName & ":" & CStr(ControllerBslot), ControllerBShape)
+                    DrawFCLine(moduleb, "Connections.LoopIn", ControllerBShape, "Connections.Port_" & PCIPort, "5")
                 End If
             End If
         End If
 
         ' Outgoing cables need both out ports and are drawn only from the last shelf, in blue,
         ' crossing over: module A to the B-side shape and module B to the A-side shape.
-        If (Not (portout Is Nothing)) AndAlso (Not (portstwo Is Nothing)) Then
+        If (Not (portouta Is Nothing)) AndAlso (Not (portoutb Is Nothing)) Then
             If isShelfLastInStack(myDiskShelf.DiskShelfID) Then
                 ' The cables in may have left card shapes in these; the cables out start from the
                 ' controllers again.
-                ControllerShapes.TryGetValue(ControllerAName, diskshelfa)
-                If ControllerBName IsNot Nothing Then ControllerShapes.TryGetValue(ControllerBName, diskshelfb)
-                If Controlleroutslot = 0 Then
-                    DrawFCLine(modulea, "Connections.LoopOut", diskshelfb, "Connections.Port_" & portout, "RGB(51,102,255)")
+                ControllerShapes.TryGetValue(ControllerAName, ControllerAShape)
+                If ControllerBName IsNot Nothing Then ControllerShapes.TryGetValue(ControllerBName, ControllerBShape)
+                If ControllerOutAslot = 0 Then
+                    DrawFCLine(modulea, "Connections.LoopOut", ControllerBShape, "Connections.Port_" & portouta, "RGB(51,102,255)")
                 Else
-                    Dim portouth As String = portout.Substring(1, 1)
-                    PCICardShapes.TryGetValue(ControllerBName & ":" & CStr(Controlleroutslot), diskshelfb)
-                    DrawFCLine(modulea, "Connections.LoopOut", diskshelfb, "Connections.Port_" & portouth, "RGB(51,102,255)")
+                    Dim portouth As String = portouta.Substring(1, 1)
+                    PCICardShapes.TryGetValue(ControllerBName & ":" & CStr(ControllerOutAslot), ControllerBShape)
+                    DrawFCLine(modulea, "Connections.LoopOut", ControllerBShape, "Connections.Port_" & portouth, "RGB(51,102,255)")
                 End If
-                If Not (diskshelfb Is Nothing) Then
-                    If Controllertwoslot = 0 Then
-                        DrawFCLine(moduleb, "Connections.LoopOut", diskshelfa, "Connections.Port_" & portstwo, "RGB(51,102,255)")
+                If Not (ControllerBShape Is Nothing) Then
+                    If ControllerOutBslot = 0 Then
+                        DrawFCLine(moduleb, "Connections.LoopOut", ControllerAShape, "Connections.Port_" & portoutb, "RGB(51,102,255)")
                     Else
-                        Dim portouth As String = portstwo.Substring(1, 1)
-                        PCICardShapes.TryGetValue(ControllerAName & ":" & CStr(Controllertwoslot), diskshelfa)
-                        DrawFCLine(moduleb, "Connections.LoopOut", diskshelfa, "Connections.Port_" & portouth, "RGB(51,102,255)")
+                        Dim portouth As String = portoutb.Substring(1, 1)
+                        PCICardShapes.TryGetValue(ControllerAName & ":" & CStr(ControllerOutBslot), ControllerAShape)
+                        DrawFCLine(moduleb, "Connections.LoopOut", ControllerAShape, "Connections.Port_" & portouth, "RGB(51,102,255)")
                     End If
                 End If
             End If
