@@ -40,7 +40,7 @@ Module Visio_LogicalView
         Dim aggrID As Integer
         ''' <summary>
         ''' Top y available to the first sub-container. logical_draw_aggrs passes
-        ''' legend_right_side, which is 192 on a fresh page.
+        ''' cursor_y, which is 192 on a fresh page.
         ''' </summary>
         Dim start_y As Double
         Dim numberOfContainers As Integer
@@ -681,7 +681,7 @@ Module Visio_LogicalView
         Dim legend_height As Double = 18
         ' Running top y on the current page. Each drawn sub-container moves it down, and a new
         ' page resets it to 192.
-        Dim legend_right_side As Double = max_y
+        Dim cursor_y As Double = max_y
         Dim legend_offset As Double = 228
 
         Dim AggrContain As AggrContainer
@@ -715,7 +715,7 @@ Module Visio_LogicalView
 
 
             ' Builds the whole layout for this aggregate, starting at the current cursor.
-            AggrContain = New AggrContainer(aggrName, aggrRow.AggregateID, usablesize, allocatedSpace, disks, dtype, legend_right_side)
+            AggrContain = New AggrContainer(aggrName, aggrRow.AggregateID, usablesize, allocatedSpace, disks, dtype, cursor_y)
 
             ' Becomes True after the aggregate's first sub-container is drawn. Each later
             ' piece of the same aggregate then goes on a new page and carries the "(Cont)"
@@ -728,7 +728,7 @@ Module Visio_LogicalView
                 ' Breaks to a new page for every continued piece. A first piece also moves to
                 ' a new page when the page is already in use, fewer than 20 units would remain
                 ' below it, and it is shorter than 172.
-                If isContinued Or (legend_right_side < max_y AndAlso legend_right_side - aggrSubC.Height < min_y AndAlso aggrSubC.Height < 172) Then
+                If isContinued Or (cursor_y < max_y AndAlso cursor_y - aggrSubC.Height < min_y AndAlso aggrSubC.Height < 172) Then
                     container_index = container_index + 1
                     ' The index is incremented first, so the test is always true. The page
                     ' name and title both carry the new index.
@@ -740,18 +740,18 @@ Module Visio_LogicalView
                     'Draw Legend for continued container
                     logical_legend()
                     ' Resets the cursor to the top of the new page, below the legend.
-                    legend_right_side = max_y
+                    cursor_y = max_y
                 End If
 
                 ' Sub-containers with no positive height are skipped, and so is the cursor
                 ' move.
                 If aggrSubC.Height > 0 Then
 
-                    AggrContain.Draw(legend_right_side, aggrSubC.Height, isContinued)
-                    aggrSubC.DrawVols(legend_right_side)
+                    AggrContain.Draw(cursor_y, aggrSubC.Height, isContinued)
+                    aggrSubC.DrawVols(cursor_y)
                     ' Moves down by the box height plus 5, covering the two 2-high label lines
                     ' and a gap. For example, 192 - 40 - 5 = 147.
-                    legend_right_side = legend_right_side - aggrSubC.Height - 1 - 2 - 2
+                    cursor_y = cursor_y - aggrSubC.Height - 1 - 2 - 2
                     isContinued = True
                 End If
 
