@@ -128,10 +128,10 @@ Module Visio_LogicalView
         Public Sub LayoutSubContainers()
             Dim aggrSubContain As AggrSubContainer
 
-            Dim row As Long = 0
-            Dim col As Long = 0
+            Dim grid_col As Long = 0
+            Dim vol_count As Long = 0
             Dim h As Double = 0
-            Dim next_row As Long = 0
+            Dim grid_row As Long = 0
             ' heights(i) holds the tallest volume in grid row i of the current sub-container.
             ' It is used to find where the next grid row starts and the sub-container's total
             ' height.
@@ -147,10 +147,10 @@ Module Visio_LogicalView
 
             Dim VolumeSorter As New VolHeightComparer()
 
-            row = 0
-            next_row = 0
+            grid_col = 0
+            grid_row = 0
             start_y = 0
-            col = 0
+            vol_count = 0
             ' If sorting throws, the message is shown and layout goes on with the volumes in
             ' selection order.
             Try
@@ -178,19 +178,19 @@ Module Visio_LogicalView
                 ' 9.3.
                 Dim h2 As Double = getVolHeight(lRows.Length)
 
-                ' col counts volumes placed in the current sub-container. With col 4, next_row
-                ' is 1 (second grid row) and row is 1, which SetAggrCoords uses as the column.
-                next_row = Math.Floor(col / volume_columns)
-                row = col Mod volume_columns
-                If heights(next_row) < h2 Then
-                    heights(next_row) = h2
+                ' vol_count counts volumes placed in the current sub-container. With vol_count
+                ' 4, grid_row is 1 (second grid row) and grid_col is 1.
+                grid_row = Math.Floor(vol_count / volume_columns)
+                grid_col = vol_count Mod volume_columns
+                If heights(grid_row) < h2 Then
+                    heights(grid_row) = h2
                 End If
 
                 ' find "next row" start point
                 nextRow_start_y = 0
                 ' Each earlier grid row adds its height plus 3. If heights(0) is 9.3, grid row
                 ' 1 starts 12.3 below the top.
-                For loopcnt = 0 To next_row - 1
+                For loopcnt = 0 To grid_row - 1
                     nextRow_start_y = nextRow_start_y + heights(loopcnt) + 2 + 1
                 Next
 
@@ -202,18 +202,18 @@ Module Visio_LogicalView
 
                         ' An empty volume that doesn't fit closes the current sub-container
                         ' and starts a new one at grid row 0, column 0, on a fresh page. The
-                        ' closed one holds the grid rows above next_row, and next_row itself
+                        ' closed one holds the grid rows above grid_row, and grid_row itself
                         ' when volumes already sit in it.
-                        aggrSubContain.Height = nextRow_start_y + If(row > 0, heights(next_row) + 2 + 1, 0) + 3
+                        aggrSubContain.Height = nextRow_start_y + If(grid_col > 0, heights(grid_row) + 2 + 1, 0) + 3
                         If aggrSubContain.volList.Count > 0 Then
                             aggSubContainerList.Add(aggrSubContain)
                         End If
 
-                        next_row = 0
-                        row = 0
-                        col = 0
+                        grid_row = 0
+                        grid_col = 0
+                        vol_count = 0
                         Array.Clear(heights, 0, heights.Length)
-                        heights(next_row) = h2
+                        heights(grid_row) = h2
                         nextRow_start_y = 0
                         vol_start_y = max_y
                         aggrSubContain = New AggrSubContainer()
@@ -222,11 +222,11 @@ Module Visio_LogicalView
                     ' The two-argument constructor takes every LUN of the volume.
                     volCont = New VolContainer(volumeRow, lRows)
 
-                    volCont.SetAggrCoords(next_row, row, nextRow_start_y)
+                    volCont.SetAggrCoords(grid_row, grid_col, nextRow_start_y)
                     volCont.SetParentShape(MasterShape)
 
                     aggrSubContain.volList.Add(volCont)
-                    col = col + 1
+                    vol_count = vol_count + 1
                 Else
                     ' Vol will fit, but possibly not all of it's LUNS
 
@@ -234,7 +234,7 @@ Module Visio_LogicalView
                     topy = vol_start_y - nextRow_start_y - 20 - 3 - 2 - 1
                     ' The grid row's height is set to the remaining room, topy, which is the
                     ' space left after the same 26-unit margin used in the fit test.
-                    heights(next_row) = topy
+                    heights(grid_row) = topy
 
                     ' now start image of volume(s)
                     lun_cnt = 0
@@ -256,7 +256,7 @@ Module Visio_LogicalView
                             vol_luns = lRows.Length - lun_cnt
                         End If
 
-                        row = col Mod volume_columns
+                        grid_col = vol_count Mod volume_columns
                         ' When not even one LUN fits, nothing is added for this pass and the
                         ' leftover loop below takes the remaining LUNs.
                         If vol_luns <= 0 Then
@@ -264,13 +264,13 @@ Module Visio_LogicalView
                         End If
 
                         volCont = New VolContainer(volumeRow, lRows, startIndex, vol_luns)
-                        volCont.SetAggrCoords(next_row, row, nextRow_start_y)
+                        volCont.SetAggrCoords(grid_row, grid_col, nextRow_start_y)
                         aggrSubContain.volList.Add(volCont)
-                        col = col + 1
+                        vol_count = vol_count + 1
                         h2 = h2 + h
                         lun_cnt = lun_cnt + vol_luns
                         startIndex = lun_cnt
-                    Loop Until col Mod volume_columns = 0 Or lun_cnt >= lRows.Length
+                    Loop Until vol_count Mod volume_columns = 0 Or lun_cnt >= lRows.Length
 
                     ' handled leftover LUN (if any)
                     Dim hasLeftover As Boolean = False
@@ -279,7 +279,7 @@ Module Visio_LogicalView
                     Do While lun_cnt < lRows.Length ' leftover
                         hasLeftover = True
                         ' close this row
-                        For loopcnt = 0 To next_row
+                        For loopcnt = 0 To grid_row
                             ' Total height of the closed sub-container: the sum of its grid
                             ' row heights plus 3 per row, plus 3 more.
                             start_y = start_y + heights(loopcnt) + 2 + 1
@@ -291,9 +291,9 @@ Module Visio_LogicalView
                             aggSubContainerList.Add(aggrSubContain)
                         End If
                         start_y = 0
-                        row = 0   ' starting new one
-                        next_row = 0
-                        col = 0  ' starting 1st volume of this row
+                        grid_col = 0   ' starting new one
+                        grid_row = 0
+                        vol_count = 0  ' starting 1st volume of this row
                         Array.Clear(heights, 0, heights.Length)
                         ' A fresh sub-container is assumed to start at 192, leaving 192 - 26 =
                         ' 166 for LUN pieces.
@@ -301,10 +301,10 @@ Module Visio_LogicalView
                         aggrSubContain = New AggrSubContainer()
 
 
-                        ' Only grid row 0 is filled here. Once three pieces are placed, col
-                        ' reaches 3, next_row becomes 1 and the outer loop opens another
+                        ' Only grid row 0 is filled here. Once three pieces are placed,
+                        ' vol_count reaches 3, grid_row becomes 1 and the outer loop opens another
                         ' sub-container.
-                        Do While next_row = 0 AndAlso lun_cnt < lRows.Length
+                        Do While grid_row = 0 AndAlso lun_cnt < lRows.Length
                             ' start a new volume
                             h = getVolHeight(lRows.Length - lun_cnt)
                             If h > topy Then
@@ -316,18 +316,18 @@ Module Visio_LogicalView
                             volCont = New VolContainer(volumeRow, lRows, startIndex, vol_luns)
                             ' Pieces in a new sub-container start at its top, so the y offset
                             ' is 0.
-                            volCont.SetAggrCoords(next_row, row, 0)
+                            volCont.SetAggrCoords(grid_row, grid_col, 0)
                             aggrSubContain.volList.Add(volCont)
 
 
                             ' next volume
-                            col = col + 1
+                            vol_count = vol_count + 1
                             h2 = h2 + h
                             lun_cnt = lun_cnt + vol_luns
-                            next_row = Math.Floor(col / volume_columns)
-                            row = col Mod volume_columns
-                            If heights(next_row) < h Then
-                                heights(next_row) = h
+                            grid_row = Math.Floor(vol_count / volume_columns)
+                            grid_col = vol_count Mod volume_columns
+                            If heights(grid_row) < h Then
+                                heights(grid_row) = h
                             End If
                             startIndex = lun_cnt
                         Loop
@@ -343,7 +343,7 @@ Module Visio_LogicalView
             Next
 
             ' determine last heights
-            For loopcnt = 0 To next_row
+            For loopcnt = 0 To grid_row
                 ' Closes the last sub-container with the same height rule used when one is
                 ' closed mid-layout.
                 start_y = start_y + heights(loopcnt) + 2 + 1
