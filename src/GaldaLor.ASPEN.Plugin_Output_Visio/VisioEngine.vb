@@ -15,12 +15,12 @@ Imports Microsoft.Office.Interop
 Public Module VisioEngine
 
     ' Global VisioLib objects
-    Friend vizApp As Visio.Application
     ''' <summary>
     ''' vizApp is the single running Visio instance that every undo scope and stencil open in this
     ''' module goes through; SaveVisio sets it to Nothing, so StartVisio has to run again before any
     ''' further drawing.
     ''' </summary>
+    Friend vizApp As Visio.Application
     Friend vizPages As Visio.Pages
     Friend vizFrontPage As Visio.Page
     Friend vizRearPage As Visio.Page
@@ -47,12 +47,12 @@ Public Module VisioEngine
     '********* Document Object Definitions - Used for low level access *********
     '********************************************************************************************
 
-    Friend disks_Stencil As Visio.Document
     ''' <summary>
     ''' Each stencil document is opened once by open_stencils and then used only to look up masters
     ''' by name, so a master name built from a model string must exist in the matching stencil or
     ''' the ItemU/Item lookup fails.
     ''' </summary>
+    Friend disks_Stencil As Visio.Document
     Friend cab_Stencil As Visio.Document
     Friend ess_Stencil As Visio.Document
     Friend fas_Stencil As Visio.Document
@@ -83,11 +83,11 @@ Public Module VisioEngine
 #Region "ShapeType"
     'LOOK HERE -- There are color definitions already here in Visio bu have not been used in the Plugin yet.
     '   --- These may come in handy later   ---
-    Public Const color_light_yellow As String = "RGB(255,255,153)"
     ''' <summary>
     ''' These colour values are formula text, either an RGB(...) expression or a bare number, so any
     ''' of them can be assigned directly to a cell's FormulaU.
     ''' </summary>
+    Public Const color_light_yellow As String = "RGB(255,255,153)"
     Public Const color_tan As String = "RGB(255,204,153)"
     Public Const color_lightblue As String = "RGB(51,102,255)"
     Public Const color_lightgreen As String = "RGB(51,153,102)"

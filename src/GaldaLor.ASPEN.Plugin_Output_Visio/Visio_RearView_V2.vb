@@ -26,11 +26,11 @@ Module Visio_RearView_V2
     Dim scale As Long
 
     'Shelf Layout
-    Public shelfrow1_y As Long
     ''' <summary>
     ''' Layout fields are written only by SetScale and stay zero until it runs; being Long they
     ''' round fractional results, so 50 - 36.75 = 13.25 is stored as 13.
     ''' </summary>
+    Public shelfrow1_y As Long
     Public shelfrow2_y As Long
     Public head_y As Long
 

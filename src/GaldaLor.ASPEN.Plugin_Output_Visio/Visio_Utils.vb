@@ -17,11 +17,11 @@ Public Module Visio_Utils
     ''' </summary>
     Friend front_cab(8) As Shape
     Friend front_cab_slots(8, 42) As Shape
+    Dim y_ptr As Double
     ''' <summary>
     ''' Of the scale routines below, only change_scale_to_12inch_per_foot assigns y_upper and
     ''' y_lower (192 and 18).
     ''' </summary>
-    Dim y_ptr As Double
     Dim y_upper As Double
     Dim y_lower As Double
     Dim _Shapes As Dictionary(Of String, Shape)
