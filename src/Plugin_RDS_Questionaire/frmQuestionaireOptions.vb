@@ -117,61 +117,61 @@ Public Class frmQuestionaireOptions
         For Each item As KeyValuePair(Of String, List(Of String)) In sheetOptionsList
             Dim optionsList As List(Of String) = item.Value
             Dim moduleName As String = item.Key
-            Dim c As GroupBox
-            Dim p As CheckBox
-            Dim lastLeft As Long
+            Dim box As GroupBox
+            Dim cb As CheckBox
+            Dim checkboxTop As Long
 
             If optionsList.Count = 0 Then Continue For
 
             ' Looks the box up by name, so repeated calls reuse the box instead of adding another.
-            c = Me.Controls(String.Format("RDSModule_Groupbox_{0}_Options", moduleName))
+            box = Me.Controls(String.Format("RDSModule_Groupbox_{0}_Options", moduleName))
 
             'If this doesn't exist, we need to create it
-            If c Is Nothing Then
+            If box Is Nothing Then
                 'Needs to be created
-                c = New GroupBox
-                c.Name = String.Format("RDSModule_Groupbox_{0}_Options", moduleName)
+                box = New GroupBox
+                box.Name = String.Format("RDSModule_Groupbox_{0}_Options", moduleName)
                 ' The box and its checkboxes are added to the form only on the pass that creates
                 ' it.
                 addToControl = True
             End If
 
             ' 23pixels is about 1.33 lines
-            c.Width = 175
+            box.Width = 175
             ' For 3 options: 3*23+24 = 93 pixels; the next visible box then starts at 11+93+6 =
             ' 110.
-            c.Height = (optionsList.Count * 23) + 24
-            c.Text = String.Format("{0} Options", moduleName)
-            c.Visible = isModuleEnabled(moduleName)
+            box.Height = (optionsList.Count * 23) + 24
+            box.Text = String.Format("{0} Options", moduleName)
+            box.Visible = isModuleEnabled(moduleName)
 
-            If c.Visible Then
-                c.Location = New Point(558, lastTop)
+            If box.Visible Then
+                box.Location = New Point(558, lastTop)
 
                 lastGroupBoxControlIndex += 1
                 ' Hidden boxes keep their old Location and take no vertical space.
-                lastTop += c.Height + 6
+                lastTop += box.Height + 6
             End If
 
-            ' lastLeft is used as the Y coordinate of each checkbox, stepping 23 pixels from 20.
-            lastLeft = 20
+            ' Each checkbox sits 23 pixels below the one before it, the first at 20.
+            checkboxTop = 20
 
             'Add the controls
 
             If addToControl Then
                 For Each optionName As String In optionsList
-                    p = New CheckBox
-                    p.Text = optionName
-                    p.Name = String.Format("ModuleOption_Checkbox_{0}_{1}", moduleName, optionName)
-                    p.Checked = False
-                    p.Location = New Point(6, lastLeft)
+                    cb = New CheckBox
+                    cb.Text = optionName
+                    cb.Name = String.Format("ModuleOption_Checkbox_{0}_{1}", moduleName, optionName)
+                    cb.Checked = False
+                    cb.Location = New Point(6, checkboxTop)
 
                     'Add
-                    lastLeft += 23
-                    c.Controls.Add(p)
+                    checkboxTop += 23
+                    box.Controls.Add(cb)
                 Next
             End If
 
-            If addToControl Then Me.Controls.Add(c)
+            If addToControl Then Me.Controls.Add(box)
         Next
 
 
