@@ -499,10 +499,6 @@ Public Module VisioEngine
         'numbers are used because the head shapes are by defualt too big and overlaps adajacent head labels
 
         'sets up autosizing of the shape such that the shapes are scaled down correctly
-
-        'numbers are used because the head shapes are by defualt too big and overlaps adajacent head labels
-
-        'sets up autosizing of the shape such that the shapes are scaled down correctly
         head_shape.CellsSRC(Visio.VisSectionIndices.visSectionControls, 0, 1).FormulaU = "Height*3600"
         ' Row 0 of the controls section receives Width*0.95 in cell 0 and Height*3600 in cell 1;
         ' the comments above say these formulas scale the head shape down so its label does not
