@@ -10,7 +10,7 @@ Imports System.Security.Cryptography
 
 Imports System.Data
 
-Imports SynergyPluginAPI
+Imports com.galdalor.pelnevan.synergy.pluginAPI
 
 Imports ASPEN_Utils.DBHelper
 Imports ASPEN_Utils.FilerDataSet
