@@ -510,20 +510,20 @@ Public Module WAFL
     Public Function AggrUsableSize(ByVal DiskModel As String, ByVal DiskCount As Long, ByVal RGSize As Long, ByVal RaidType As String, ByVal SnapReserve As Double, ByVal SyncMirrored As Boolean, _
                                    Optional ByVal unit As String = "MB") As UInt32
         Dim diskSize As Integer = 0
-        Dim DataDisksInFullRG As Long
+        Dim ParityDisks As Long
         Dim DisksInPartialRG As Long
-        Dim AggrDataSizePartialRG As Long
-        Dim DisksInFullRG As UInt32 = 0
+        Dim DataDisks As Long
+        Dim RGCount As UInt32 = 0
         Dim MinDisks As Long
-        Dim ParityDisksInPartialRG As Long
-        Dim memoryOverhead As UInt64
-        Dim memoryOverheadDisks As Long = 0
+        Dim ParityDisksInRG As Long
+        Dim UsableSize As UInt64
+        Dim OverheadMB As Long = 0
 
-        AggrDataSizePartialRG = 0
-        DataDisksInFullRG = 0
+        DataDisks = 0
+        ParityDisks = 0
         DisksInPartialRG = 0
-        DisksInFullRG = 0
-        ParityDisksInPartialRG = 2
+        RGCount = 0
+        ParityDisksInRG = 2
 
         If DiskModel Is Nothing Then
             Return 0
@@ -533,7 +533,7 @@ Public Module WAFL
             Return 0
         End If
 
-        ParityDisksInPartialRG = ParityDisksPerRG(RaidType)
+        ParityDisksInRG = ParityDisksPerRG(RaidType)
         MinDisks = MinDisksPerRG(RaidType)
         ' RGSize is raised to the RAID type's minimum, which is always at least 1, so 0 for
         ' RAID-DP becomes 3 and the divisions below never divide by zero.
@@ -549,7 +549,7 @@ Public Module WAFL
             End If
         End If
         '---- Get Number of Full and Partial RAID GROUPS
-        DisksInFullRG = Math.Ceiling(DiskCount / RGSize)
+        RGCount = Math.Ceiling(DiskCount / RGSize)
         DisksInPartialRG = DiskCount Mod RGSize
 
         If DiskModel = "" Then
@@ -560,37 +560,37 @@ Public Module WAFL
         diskSize = GetDiskSizeMB(DiskModel)
 
         '---- Get Number of DATA DISKS in Full and Partial RAID GROUPS
-        DataDisksInFullRG = DisksInFullRG * ParityDisksInPartialRG
+        ParityDisks = RGCount * ParityDisksInRG
 
-        ' DisksInFullRG holds the number of RAID groups (disks over group size, rounded up), and
-        ' DataDisksInFullRG that number times parity disks per group. So this leaves the data
+        ' RGCount holds the number of RAID groups (disks over group size, rounded up), and
+        ' ParityDisks that number times parity disks per group. So this leaves the data
         ' disks: 20 RAID-DP disks with RGSize 16 make 2 groups, 4 parity disks and 16 data disks.
-        AggrDataSizePartialRG = DiskCount - DataDisksInFullRG
+        DataDisks = DiskCount - ParityDisks
 
         ' With no data disks left, as with 2 RAID-DP disks, the function ends without a Return and
         ' yields 0; an unit not listed below does the same.
-        If AggrDataSizePartialRG >= 1 Then
+        If DataDisks >= 1 Then
             '----- For workaround for BUG 180955
-            memoryOverheadDisks = AggrDataSizePartialRG * 20.5
+            OverheadMB = DataDisks * 20.5
             ' Worked example: 16 data disks give an overhead of 16 × 20.5 = 328. With a 1000 MB
             ' disk and SnapReserve 0.05, (16000 − 328) × 0.9 × 0.95 = 13399.56, which CULng rounds
             ' to 13400 MB.
-            memoryOverhead = CULng(((diskSize * AggrDataSizePartialRG - memoryOverheadDisks) * 0.9) * (1.0 - SnapReserve))
+            UsableSize = CULng(((diskSize * DataDisks - OverheadMB) * 0.9) * (1.0 - SnapReserve))
 
             '----- Return value based on given Capacity Unit
             Select Case unit
                 Case "KB"
                     ' KB multiplies by 1024, and Convert.ToUInt32 throws OverflowException once
                     ' the MB figure passes 4194303.
-                    Return Convert.ToUInt32(memoryOverhead * 1024)
+                    Return Convert.ToUInt32(UsableSize * 1024)
                 Case "MB"
-                    Return memoryOverhead
+                    Return UsableSize
                 Case "GB"
                     ' GB and TB divide with /, giving a Double that is rounded to a whole UInt32,
                     ' so 13400 MB returns 13 for GB and 0 for TB.
-                    Return memoryOverhead / 1024
+                    Return UsableSize / 1024
                 Case "TB"
-                    Return memoryOverhead / 1024 / 1024
+                    Return UsableSize / 1024 / 1024
             End Select
         End If
 
