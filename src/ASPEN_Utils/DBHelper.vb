@@ -2052,26 +2052,26 @@ NextRow:
 	End Function
 
 	''' <summary>
-	''' True when the shelf's ShelfID is the lowest in its stack. maxID starts at 7, above the 1 to
+	''' True when the shelf's ShelfID is the lowest in its stack. minID starts at 7, above the 1 to
 	''' 6 numbers getNextShelfNumber hands out, and is lowered to the smallest ID found. Shelves 2,
 	''' 3, 5 make shelf 2 first. The shelf row is dereferenced without a Nothing check.
 	''' </summary>
 	Public Function isShelfFirstInStack(ByVal ShelfID As Long) As Boolean
 		Dim dsRow As FilerDataSet.DiskShelfRow
 		Dim result As Boolean = False
-		Dim maxID As Long
+		Dim minID As Long
 
 		dsRow = ASPEN_Globals.FilerDS.DiskShelf.FindByDiskShelfID(ShelfID)
 		' The search includes the shelf itself, so the lowest ID found can never be above its own,
 		' and a lone shelf is both first and last.
-		maxID = 7
+		minID = 7
 		For Each row As FilerDataSet.DiskShelfRow In ASPEN_Globals.FilerDS.DiskShelf.Select("StackID = " & dsRow.StackID)
-			If row.ShelfID < maxID Then
-				maxID = row.ShelfID
+			If row.ShelfID < minID Then
+				minID = row.ShelfID
 			End If
 		Next
 
-		If dsRow.ShelfID <= maxID Then Return True Else Return False
+		If dsRow.ShelfID <= minID Then Return True Else Return False
 	End Function
 
 	''' <summary>
