@@ -1939,9 +1939,9 @@ NextRow:
 	''' The function declares no return type, so it returns Object holding the port's Used flag.
 	''' </summary>
 	Public Function isPortused(ByVal portid As Integer)
-		Dim rows As FilerDataSet.FilerPortRow
-		rows = ASPEN_Globals.FilerDS.FilerPort.FindByPortID(portid)
-		If rows.Used Then
+		Dim portRow As FilerDataSet.FilerPortRow
+		portRow = ASPEN_Globals.FilerDS.FilerPort.FindByPortID(portid)
+		If portRow.Used Then
 			Return True
 		Else
 			Return False
@@ -2022,11 +2022,11 @@ NextRow:
 	''' appear as a pending edit.
 	''' </summary>
 	Public Sub setFilerPortStatus(ByVal portid As Integer, ByVal isUsed As Boolean)
-		Dim rows As FilerDataSet.FilerPortRow
+		Dim portRow As FilerDataSet.FilerPortRow
 
-		rows = ASPEN_Globals.FilerDS.FilerPort.FindByPortID(portid)
-		rows.Used = isUsed
-		rows.AcceptChanges()
+		portRow = ASPEN_Globals.FilerDS.FilerPort.FindByPortID(portid)
+		portRow.Used = isUsed
+		portRow.AcceptChanges()
 	End Sub
 
 	''' <summary>
