@@ -1349,7 +1349,7 @@ NextRow:
 
 		' Then, check our shelf-filer combo.
 
-		Dim clustershelf As FilerDataSet.StorageSystemRow
+		Dim ssrow As FilerDataSet.StorageSystemRow
 		Dim RU1 As Long = 3
 		' The controller row supplies both the model for the height lookup and the controller's
 		' own cabinet position.
@@ -1365,11 +1365,11 @@ NextRow:
 		End If
 
 		' If this is a cluster, check again for the other Filer.
-		clustershelf = ASPEN_Globals.FilerDS.StorageSystem.FindByClusterID(Filer1.ClusterID)
+		ssrow = ASPEN_Globals.FilerDS.StorageSystem.FindByClusterID(Filer1.ClusterID)
 		' The partner is tested using RU1, the primary controller's height. It is skipped when
 		' ASPEN_Util.isSingleEnclosure is true for its model.
-		If clustershelf.Clustered Then
-			Dim Filer2 As FilerDataSet.FilerRow = ASPEN_Globals.FilerDS.Filer.FindByFilerID(clustershelf.PartnerFilerID)
+		If ssrow.Clustered Then
+			Dim Filer2 As FilerDataSet.FilerRow = ASPEN_Globals.FilerDS.Filer.FindByFilerID(ssrow.PartnerFilerID)
 			'Filer 2 is not vseries or wftocluster
 			If Not ASPEN_Util.isSingleEnclosure(Filer2.Model) Then
 
@@ -1421,12 +1421,12 @@ NextRow:
 
 		' Then, check our shelf-filer combo.
 
-		Dim clustershelf As FilerDataSet.StorageSystemRow = ASPEN_Globals.FilerDS.StorageSystem.FindByClusterID(clusterid)
+		Dim ssrow As FilerDataSet.StorageSystemRow = ASPEN_Globals.FilerDS.StorageSystem.FindByClusterID(clusterid)
 		Dim RU1 As Long = 3
 		' An unknown clusterid skips the controller checks, so only the shelf checks decide the
 		' result.
-		If Not clustershelf Is Nothing Then
-			Filer1 = ASPEN_Globals.FilerDS.Filer.FindByFilerID(clustershelf.PrimaryFilerID)
+		If Not ssrow Is Nothing Then
+			Filer1 = ASPEN_Globals.FilerDS.Filer.FindByFilerID(ssrow.PrimaryFilerID)
 
 
 			' Find the RU of our current
@@ -1440,8 +1440,8 @@ NextRow:
 			End If
 
 			' If this is a cluster, check again for the other Filer.
-			If clustershelf.Clustered Then
-				Filer2 = ASPEN_Globals.FilerDS.Filer.FindByFilerID(clustershelf.PartnerFilerID)
+			If ssrow.Clustered Then
+				Filer2 = ASPEN_Globals.FilerDS.Filer.FindByFilerID(ssrow.PartnerFilerID)
 				'Filer 2 is not vseries or wftocluster
 				If Not ASPEN_Util.isSingleEnclosure(Filer2.Model) Then
 					If ASPEN_Util.CabinetCollision(cabinet, slot, RU, Filer2.Cabinet, Filer2.CabinetSlot, RU1) Then
