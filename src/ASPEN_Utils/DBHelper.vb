@@ -1401,11 +1401,11 @@ NextRow:
 
 		' Get all the disk shelves on this controller.
 		Dim shelfcollection() As FilerDataSet.DiskShelfRow = ASPEN_Globals.FilerDS.DiskShelf.Select("clusterid =" & clusterid)
-		Dim shelfmod As FilerDataSet.DiskShelfRow
+		Dim shelf As FilerDataSet.DiskShelfRow
 
 		' Make sure we haven't assigned this cabinet/slot to this shelf.
-		For Each shelfmod In shelfcollection
-			If (shelfmod.DiskShelfID = diskShelfID) AndAlso (shelfmod.Cabinet = cabinet) AndAlso (shelfmod.CabinetSlot = slot) Then
+		For Each shelf In shelfcollection
+			If (shelf.DiskShelfID = diskShelfID) AndAlso (shelf.Cabinet = cabinet) AndAlso (shelf.CabinetSlot = slot) Then
 				' Same cabinet/slot assigned to this disk shelf. Return no
 				' collisions.
 				Return False
@@ -1413,7 +1413,7 @@ NextRow:
 
 			' Make sure we are not using any existing cabinet/slot combo
 			' for this shelf.
-			If shelfmod.DiskShelfID <> diskShelfID AndAlso ASPEN_Util.CabinetCollision(cabinet, slot, RU, shelfmod.Cabinet, shelfmod.CabinetSlot, 3) Then
+			If shelf.DiskShelfID <> diskShelfID AndAlso ASPEN_Util.CabinetCollision(cabinet, slot, RU, shelf.Cabinet, shelf.CabinetSlot, 3) Then
 				' Found a collision.
 				Return True
 			End If
