@@ -1687,11 +1687,11 @@ NextRow:
 		Dim i, j As Long
 		Dim shelf As FilerDataSet.DiskShelfRow
 
-		Dim KClusterID As Long = ASPEN_Globals.FilerDS.Filer.FindByFilerID(ControllerID).ClusterID
+		Dim ClusterID As Long = ASPEN_Globals.FilerDS.Filer.FindByFilerID(ControllerID).ClusterID
 		Dim maxCabinet As Long = 0
 		' ShelfStack rows are matched on ClusterID, so the controller's own FilerID plays no
 		' further part.
-		Dim Sstacks() As DataRow = ASPEN_Globals.FilerDS.ShelfStack.Select("ClusterID = " & KClusterID)
+		Dim Sstacks() As DataRow = ASPEN_Globals.FilerDS.ShelfStack.Select("ClusterID = " & ClusterID)
 		Dim sstackrow As FilerDataSet.ShelfStackRow
 		For i = 0 To Sstacks.Length - 1
 			sstackrow = CType(Sstacks(i), FilerDataSet.ShelfStackRow)
@@ -1863,7 +1863,7 @@ NextRow:
 		Dim path_vol As String = Nothing
 		Dim path_qt As String = Nothing
 		Dim path_lun As String = Nothing
-		Dim wid As Long = -1
+		Dim LunID As Long = -1
 
 		' Levels of matching:
 		' Match 0 = the entire string
@@ -1877,15 +1877,15 @@ NextRow:
 			path_lun = regex_vol_qt_lun.Match(LUNPath).Groups(3).ToString
 			' A qtree name that does not resolve makes GetQtreeIDByName throw, and that exception
 			' reaches the caller of GetLUNIDbyPath.
-			wid = GetLUNIDbyName(FilerID, path_lun, path_vol, path_qt)
+			LunID = GetLUNIDbyName(FilerID, path_lun, path_vol, path_qt)
 		ElseIf regex_vol_lun.IsMatch(LUNPath) Then
 			'match lun without qtree
 			path_vol = regex_vol_lun.Match(LUNPath).Groups(1).ToString
 			path_lun = regex_vol_lun.Match(LUNPath).Groups(2).ToString
-			wid = GetLUNIDbyName(FilerID, path_lun, path_vol)
+			LunID = GetLUNIDbyName(FilerID, path_lun, path_vol)
 		End If
 
-		Return wid
+		Return LunID
 	End Function
 
 	''' <summary>
