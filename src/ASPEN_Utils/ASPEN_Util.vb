@@ -406,7 +406,7 @@ Public Module ASPEN_Util
 
     Public Function GetNextInstance(ByVal dr As DataRow, ByVal Name As String, ByVal myType As NodeType) As Long
         Dim FilerID As Long = CType(dr("FilerID"), Long)
-        Dim VolumeID, QtreeID As Long
+        Dim VolumeID As Long
 
         Select Case myType
             Case NodeType.FlexVolume
@@ -420,12 +420,11 @@ Public Module ASPEN_Util
                 ' on different volumes count separately.
                 Return FilerDS.LUN.Select("FilerID = " & FilerID & " AND VolumeID = " & VolumeID & " AND Name like '" & Replace(Name, "'", "''") & "(%'").Length + 1
             Case NodeType.Qtree
-                ' Qtrees are also counted within the row's volume: the VolumeID column is read
-                ' into QtreeID and used as the VolumeID filter.
-                QtreeID = CType(dr("VolumeID"), Long)
+                ' Qtrees are also counted within the row's volume.
+                VolumeID = CType(dr("VolumeID"), Long)
                 ' Any other node type leaves the Select without a Return, so the function yields
                 ' the Long default of 0.
-                Return FilerDS.Qtree.Select("FilerID = " & FilerID & " AND VolumeID = " & QtreeID & " AND Name like '" & Replace(Name, "'", "''") & "(%'").Length + 1
+                Return FilerDS.Qtree.Select("FilerID = " & FilerID & " AND VolumeID = " & VolumeID & " AND Name like '" & Replace(Name, "'", "''") & "(%'").Length + 1
         End Select
     End Function
 
