@@ -329,7 +329,6 @@ Public Module ASPEN_Util
     End Function
 
     Public Function GetCardPortCount(ByVal CardDescription As String) As Long
-        Dim PortCount As Long = 1
         ' "Dual" anywhere gives 2, then "Quad" gives 4; a description with neither counts as a
         ' single-port card.
         If CardDescription Like "*Dual*" Then
@@ -337,7 +336,7 @@ Public Module ASPEN_Util
         ElseIf CardDescription Like "*Quad*" Then
             Return 4
         End If
-        Return PortCount
+        Return 1
     End Function
 
     ''' <summary>
@@ -353,15 +352,13 @@ Public Module ASPEN_Util
         ' GenerateSaveDir already ends with a backslash, so this adds a second one. "C:\out",
         ' "Co", "Proj" gives "C:\out\Co\Proj\\Co_Proj.ads". FixFileName collapses such doubled
         ' separators where it is applied.
-        Dim SaveFilePath = GenerateSaveDir(BaseDir, Company, Project) & "\" & GenerateSaveFileName(BaseDir, Company, Project, Version)
-        Return SaveFilePath
+        Return GenerateSaveDir(BaseDir, Company, Project) & "\" & GenerateSaveFileName(BaseDir, Company, Project, Version)
     End Function
 
     Public Function GenerateSaveFileName(ByVal BaseDir As String, ByVal Company As String, ByVal Project As String, Optional ByVal Version As String = "") As String
         ' Company and Project are trimmed and the version is appended only when non-empty. " Co ",
         ' "Proj", "2" gives "Co_Proj_2.ads".
-        Dim SaveFileName = Trim(Company) & "_" & Trim(Project) & IIf(Version <> "", "_" & Version, "") & ".ads"
-        Return SaveFileName
+        Return Trim(Company) & "_" & Trim(Project) & IIf(Version <> "", "_" & Version, "") & ".ads"
     End Function
 
     ''' <summary>
@@ -375,8 +372,7 @@ Public Module ASPEN_Util
     Public Function GenerateSaveDir(ByVal BaseDir As String, ByVal Company As String, ByVal Project As String) As String
         ' BaseDir is used as given, so a trailing backslash on it produces a doubled separator
         ' after it.
-        Dim SaveDir = BaseDir & "\" & Trim(Company) & "\" & Trim(Project) & "\"
-        Return SaveDir
+        Return BaseDir & "\" & Trim(Company) & "\" & Trim(Project) & "\"
     End Function
 
     ''' <summary>
@@ -400,8 +396,7 @@ Public Module ASPEN_Util
 
         ' A separator is added only when the base directory lacks one. "C:\out" and "C:\out\" both
         ' give "C:\out\Co\Proj\".
-        Dim SaveDir = BaseDir & IIf(Microsoft.VisualBasic.Right(BaseDir, 1) = "\", "", "\") & CompanyName & "\" & ProjectName & "\"
-        Return SaveDir
+        Return BaseDir & IIf(Microsoft.VisualBasic.Right(BaseDir, 1) = "\", "", "\") & CompanyName & "\" & ProjectName & "\"
     End Function
 
     Public Function GetNextInstance(ByVal dr As DataRow, ByVal Name As String, ByVal myType As NodeType) As Long

@@ -359,19 +359,16 @@ NextRow:
 	Public Function GetZoneMemberName(ByVal zmrow As FilerDataSet.ZoneMemberRow) As String
 		Dim hbaRow As FilerDataSet.HBARow
 		Dim fportRow As FilerDataSet.FilerPortRow
-		Dim name As String
 		Select Case zmrow.MemberType
 			Case ASPEN_Globals.NodeType.HBA
 				hbaRow = ASPEN_Globals.FilerDS.HBA.FindByHBA_ID(zmrow.MemberID)
 				If hbaRow IsNot Nothing Then
-					name = hbaRow.Hostname & ":" & hbaRow.HBADescription
-					Return name
+					Return hbaRow.Hostname & ":" & hbaRow.HBADescription
 				End If
 			Case ASPEN_Globals.NodeType.FCPort_Target
 				fportRow = ASPEN_Globals.FilerDS.FilerPort.FindByPortID(zmrow.MemberID)
 				If fportRow IsNot Nothing Then
-					name = fportRow.expController & ":" & fportRow.PortName
-					Return name
+					Return fportRow.expController & ":" & fportRow.PortName
 				End If
 		End Select
 		Return Nothing
