@@ -643,7 +643,7 @@ NextRow:
 	Public Function GetHostnamebyHostID(ByVal ID As String) As String
 		Dim hostRow As FilerDataSet.HostRow = FilerDS.Host.FindByHostID(ID)
 		If Not hostRow Is Nothing Then
-			Return CType(hostRow, FilerDataSet.HostRow).Hostname
+			Return hostRow.Hostname
 		Else
 			Throw New Exception("Can't find HostID: " & ID & " in Host DataTable.")
 		End If

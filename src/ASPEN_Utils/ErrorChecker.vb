@@ -59,7 +59,7 @@ Public Module ErrorChecker
 
             ' Usable capacity in MB, worked out from disk type, disk count, RAID group size, RAID
             ' type and mirroring. The snap reserve is passed as a fraction, so 20 becomes 0.2.
-            AggSize = AggrUsableSize(dsNode.DiskType, CInt(dsNode.Disks), CInt(dsNode.RGSize), dsNode.RAIDType, CDbl(dsNode.SnapReserve / 100), dsNode.SyncMirrored, "MB")
+            AggSize = AggrUsableSize(dsNode.DiskType, CInt(dsNode.Disks), CInt(dsNode.RGSize), dsNode.RAIDType, dsNode.SnapReserve / 100, dsNode.SyncMirrored, "MB")
             aggrUsage = GetAggrUsedSpace(dsNode.AggregateID)
             ' A usable size of zero or less, such as no disks, counts as 0% used. This avoids
             ' dividing by zero, and such an aggregate is never reported as full.

@@ -39,7 +39,7 @@ Public Class ExceptionDialog
         End If
         ' Made of the assembly version, a blank line, the summary text, another blank line, then
         ' the stack trace.
-        subject = "ASPEN Version: " & ver.ToString & newLine & newLine & TextBox_Summary.Text & newLine & newLine & TextBox_StackTrace.Text.ToString
+        subject = "ASPEN Version: " & ver.ToString & newLine & newLine & TextBox_Summary.Text & newLine & newLine & TextBox_StackTrace.Text
         Process.Start("mailto:" & emailAddress & "?subject=" & subject)
 
         Me.Close()
